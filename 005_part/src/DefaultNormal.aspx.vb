@@ -1,0 +1,4 @@
+Partial Public Class _Default
+    Inherits System.Web.UI.Page
+
+End Class
