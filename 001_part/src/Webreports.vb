@@ -387,7 +387,7 @@ Public Class Webreports
     Public Function ConferenceCommitteeReport() As DataSet
         Dim report As RptCommRptList
         report = New RptCommRptList
-        report.RptType = CommRptListType.commrpt
+        report.RptType = CommRptListType.ConferenceCommitteeReports
         report.RptOnBills = True
         report.RptOnResos = False
         ConferenceCommitteeReport = report.Generate
@@ -397,9 +397,9 @@ Public Class Webreports
         ' Any other timeframe leaves RptTimeframe as it is, because this method never sets it.
         Select Case timeframe
             Case "all"
-                report.RptTimeframe = RptTimeframe.all
+                report.RptTimeframe = RptTimeframe.AllMeasures
             Case "current"
-                report.RptTimeframe = RptTimeframe.current
+                report.RptTimeframe = RptTimeframe.ActiveMeasures
         End Select
         report.RptChamber = chamber
         report.RptOnBills = True

@@ -15,7 +15,7 @@ Partial Public Class RptIntroHB
         End If
 
         ' Display current time
-        Dim Opw As New WebShared.Webreports
+        Dim Opw As New Webreports
         lblDateTime.Text = Opw.DateTime()
 
         ' Display current session
@@ -36,7 +36,7 @@ Partial Public Class RptIntroHB
             ' Retrieve the row index stored in the 
             ' CommandArgument property.
             id = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
-            Dim Opw As New WebShared.Webreports
+            Dim Opw As New Webreports
             ' DataKeys turns the row index into the bill id that SetFilename uses to pick the file
             ' names.
             Opw.SetFilename(id)
@@ -52,7 +52,7 @@ Partial Public Class RptIntroHB
             Dim id As Integer
             index = Convert.ToInt32(e.CommandArgument)
             id = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
-            Dim Opw As New WebShared.Webreports
+            Dim Opw As New Webreports
             Opw.SetFilename(id)
             Dim htmlname As String
             htmlname = Opw.HtmlFileName

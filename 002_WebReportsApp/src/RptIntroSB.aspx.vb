@@ -16,7 +16,7 @@ Partial Public Class RptIntroSB
         End If
 
         ' Display current time
-        Dim Opw As New WebShared.Webreports
+        Dim Opw As New Webreports
         lblDateTime.Text = Opw.DateTime()
 
         ' Display current session
@@ -38,7 +38,7 @@ Partial Public Class RptIntroSB
             ' Retrieve the row index stored in the 
             ' CommandArgument property.
             id = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
-            Dim Opw As New WebShared.Webreports
+            Dim Opw As New Webreports
             ' The data key at the clicked row index is the bill id, and SetFilename turns it into
             ' the file names.
             Opw.SetFilename(id)
@@ -53,7 +53,7 @@ Partial Public Class RptIntroSB
             Dim id As Integer
             index = Convert.ToInt32(e.CommandArgument)
             id = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
-            Dim Opw As New WebShared.Webreports
+            Dim Opw As New Webreports
             Opw.SetFilename(id)
             Dim htmlname As String
             htmlname = Opw.HtmlFileName

@@ -11,7 +11,7 @@ Public Class RptStandingCommitteeH
         End If
 
         ' display date time on webpage
-        Dim dateTime As WebShared.Webreports = New WebShared.Webreports  ' datetime form shared global library
+        Dim dateTime As Webreports = New Webreports  ' datetime form shared global library
         Me.lblDateTime.Text = dateTime.DateTime()
 
         Me.SessionTitle.Text = System.Web.Configuration.WebConfigurationManager.AppSettings("SessionTitle")
@@ -31,7 +31,7 @@ Public Class RptStandingCommitteeH
             filenumber = Convert.ToInt32(Me.ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
 
             ' look up the report file name
-            Dim filenameRecord As WebShared.Webreports = New WebShared.Webreports
+            Dim filenameRecord As Webreports = New Webreports
             filenameRecord.SetFilename(filenumber)
 
             filename = filenameRecord.PdfFileName
@@ -50,7 +50,7 @@ Public Class RptStandingCommitteeH
             filenumber = Convert.ToInt32(Me.ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
 
             ' look up the report file name
-            Dim filenameRecord As WebShared.Webreports = New WebShared.Webreports
+            Dim filenameRecord As Webreports = New Webreports
             filenameRecord.SetFilename(filenumber)
 
             filename = filenameRecord.HtmlFileName

@@ -21,7 +21,7 @@ Partial Class RptToLegislature
             ReportGridView.Sort("type,number", SortDirection.Ascending)
         End If
 
-        Dim oApplication As New WebShared.ValidMeasure.Webreports()
+        Dim oApplication As New Webreports()
         lblDateTime.Text = oApplication.DateTime()
 
         ' Sets the value for the SessionTitle Label using AppSettings from web.config
@@ -35,7 +35,7 @@ Partial Class RptToLegislature
             ' CommandArgument holds the row index, which picks that row's data key, the bill ID. A
             ' non-numeric argument makes Convert.ToInt32 throw.
             Dim billID As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim oReports As New WebShared.ValidMeasure.Webreports()
+            Dim oReports As New Webreports()
             oReports.SetFilename(billID)
             ' The URL is three settings plus the file name joined as-is, with no separator added,
             ' so each setting must carry its own slashes.
@@ -48,7 +48,7 @@ Partial Class RptToLegislature
         ' Response.Redirect ends the response, so this runs only when the command was not pdfLink.
         If (e.CommandName.CompareTo("htmlLink") = 0) Then
             Dim billID As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim oReports As New WebShared.ValidMeasure.Webreports()
+            Dim oReports As New Webreports()
             oReports.SetFilename(billID)
             Dim htmlFile As String = oReports.HtmlFileName
             ' Uses AppSettings from the web.config file to set the webLink, SessionLink and html link folder location

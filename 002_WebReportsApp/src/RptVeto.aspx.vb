@@ -21,7 +21,7 @@ Partial Class veto
         End If
 
         ' Populate the DateTime Label with the DateTime from the database
-        Dim oApplication As New WebShared.ValidMeasure.Webreports()
+        Dim oApplication As New Webreports()
         ' This runs on every request, so each postback refreshes the label.
         lblDateTime.Text = oApplication.DateTime()
 
@@ -36,7 +36,7 @@ Partial Class veto
         ' CompareTo is case-sensitive, so the command names must match the markup exactly.
         If (e.CommandName.CompareTo("pdfLink") = 0) Then
             Dim billID As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim oReports As New WebShared.ValidMeasure.Webreports()
+            Dim oReports As New Webreports()
             oReports.SetFilename(billID)
             ' A missing setting joins as an empty string, so a gap in configuration shows up only
             ' as a wrong link, not an error.
@@ -47,7 +47,7 @@ Partial Class veto
 
         If (e.CommandName.CompareTo("htmlLink") = 0) Then
             Dim billID As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim oReports As New WebShared.ValidMeasure.Webreports()
+            Dim oReports As New Webreports()
             oReports.SetFilename(billID)
             Dim htmlFile As String = oReports.HtmlFileName
             ' Uses AppSettings from the web.config file to set the webLink, SessionLink and html link folder location

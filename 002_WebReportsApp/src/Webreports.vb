@@ -394,7 +394,7 @@ Public Class Webreports
     Public Function ConferenceCommitteeReport() As System.Data.DataSet
 
         Dim foo As New Reporting.RptCommRptList
-        foo.RptType = WebShared.CommRptListType.Conference
+        foo.RptType = WebShared.CommRptListType.ConferenceCommitteeReports
         foo.RptOnBills = True
         foo.RptOnResos = False
 
@@ -410,9 +410,9 @@ Public Class Webreports
         ' the report object's default.
         Select Case timeframe
             Case "all"
-                foo.RptTimeframe = WebShared.RptTimeframe.All
+                foo.RptTimeframe = WebShared.RptTimeframe.AllMeasures
             Case "current"
-                foo.RptTimeframe = WebShared.RptTimeframe.Current
+                foo.RptTimeframe = WebShared.RptTimeframe.ActiveMeasures
         End Select
         foo.RptChamber = chamber
         foo.RptOnBills = True

@@ -15,7 +15,7 @@ Partial Public Class measurespassed
         End If
 
         ' Update time 
-        Dim wr As New ValidMeasure.Webreports
+        Dim wr As New Webreports
         lblDateTime.Text = wr.DateTime
         SessionTitle.Text = WebConfigurationManager.AppSettings("SessionTitle")
         ReportTitle.Text = "Measures that Passed Legislature"
@@ -36,7 +36,7 @@ Partial Public Class measurespassed
             ' CommandArgument holds the row index within the current page, and DataKeys at that
             ' index holds the measure id.
             Dim measureid As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim wr As New ValidMeasure.Webreports
+            Dim wr As New Webreports
             wr.SetFilename(measureid)
             hyperlinkText = wr.PdfFileName
             ' The three settings and the file name are joined with no separator, so the settings
@@ -49,7 +49,7 @@ Partial Public Class measurespassed
         If e.CommandName.CompareTo("htmlLink") = 0 Then
 
             Dim measureid As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim wr As New ValidMeasure.Webreports
+            Dim wr As New Webreports
             wr.SetFilename(measureid)
             hyperlinkText = wr.HtmlFileName
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & _

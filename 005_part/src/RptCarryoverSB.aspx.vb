@@ -15,7 +15,7 @@ Partial Public Class RptCarryoverSB
         End If
 
         ' Update time 
-        Dim wr As New ValidMeasure.Webreports
+        Dim wr As New Webreports
         lblDateTime.Text = wr.DateTime
         SessionTitle.Text = WebConfigurationManager.AppSettings("SessionTitle")
         ' SessionPrev is appended right after "the ", so it must read as a session name.
@@ -39,7 +39,7 @@ Partial Public Class RptCarryoverSB
             ' CommandArgument holds the row index within the current page, and DataKeys at that
             ' index holds the measure id.
             Dim measureid As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim wr As New ValidMeasure.Webreports
+            Dim wr As New Webreports
             wr.SetFilename(measureid)
             hyperlinkText = wr.PdfFileName
            
@@ -53,7 +53,7 @@ Partial Public Class RptCarryoverSB
         If e.CommandName.CompareTo("htmlLink") = 0 Then
 
             Dim measureid As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim wr As New ValidMeasure.Webreports
+            Dim wr As New Webreports
             wr.SetFilename(measureid)
             hyperlinkText = wr.HtmlFileName
            
