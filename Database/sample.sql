@@ -56,7 +56,17 @@ INSERT INTO table_status (status_key, p_key, type, number, sortorder, chamber, s
   (18, 15, 'GM', 501, 1, 'S', '2027-02-01', 'Received and referred to EDU.', NULL),
   (19, 16, 'GM', 502, 1, 'H', '2027-02-02', 'Received and placed on file.', NULL),
   (20, 22, 'SB', 1000, 1, 'S', '2027-03-05', 'Passed Third Reading.', NULL),
-  (21, 23, 'HB', 900, 1, 'H', '2027-03-06', 'Passed Third Reading.', NULL);
+  (21, 23, 'HB', 900, 1, 'H', '2027-03-06', 'Passed Third Reading.', NULL),
+  (22, 6, 'SB', 315, 1, 'S', '2027-01-25', 'Referred to ENE, WAM.', NULL),
+  (23, 8, 'HR', 9, 1, 'H', '2027-03-03', 'Offered.', NULL),
+  (24, 10, 'SR', 11, 1, 'S', '2027-03-04', 'Offered.', NULL),
+  (25, 12, 'HCR', 6, 1, 'H', '2027-03-20', 'Disagree with Senate amendments.', NULL),
+  (26, 14, 'SCR', 8, 1, 'S', '2027-03-21', 'Disagree with House amendments.', NULL),
+  (27, 17, 'GM', 503, 1, 'D', '2027-02-03', 'Received from the Governor.', NULL),
+  (28, 18, 'JC', 1, 1, 'D', '2027-01-15', 'Received from the Judiciary.', NULL),
+  (29, 19, 'MC', 2, 1, 'D', '2027-01-16', 'Received from the Mayor.', NULL),
+  (30, 20, 'DC', 3, 1, 'D', '2027-01-17', 'Received from the Department of Health.', NULL),
+  (31, 21, 'HB', 800, 1, 'H', '2027-01-26', 'Introduced and Pass First Reading.', NULL);
 
 INSERT INTO table_act VALUES
   (1, 1, 'Act001_.pdf'), (4, 2, 'Act002_.pdf'), (2, 3, 'Act003_.pdf'), (5, 4, 'Act004_.pdf'), (3, NULL, NULL);

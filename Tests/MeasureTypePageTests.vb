@@ -1,19 +1,32 @@
 ''' <summary>The measure-type list pages of both editions, over HTTP against the running stack.</summary>
 Public Class MeasureTypePageTests
 
+    ''' <summary>Lists the page's rows, then clicks one image of the first row: its PDF (0) or, where the page has one, its HTML (1).</summary>
     <Theory>
-    <InlineData("/WebReportsApp/GMreport.aspx", "Governor's Messages", "GM501,GM502,GM503", "GM501_.pdf")>
-    Public Sub PageListsItsMeasuresAndOpensTheFirstPdf(path As String, title As String, measures As String, pdf As String)
+    <InlineData("/WebReportsApp/GMreport.aspx", "Governor's Messages", "GM501,GM502,GM503", 0, "GM501_.pdf")>
+    <InlineData("/WebReportsApp/SRreport.aspx", "Senate Resolutions Offered", "SR4,SR11", 0, "SR4_.pdf")>
+    <InlineData("/WebReportsApp/HRreport.aspx", "House Resolutions Offered", "HR3,HR9", 0, "HR3_.pdf")>
+    <InlineData("/WebReportsApp/SCRreport.aspx", "Senate Concurrent Resolutions Offered", "SCR1,SCR8", 0, "SCR1_.pdf")>
+    <InlineData("/WebReportsApp/HCRreport.aspx", "House Concurrent Resolutions Offered", "HCR2,HCR6", 0, "HCR2_HD1_.pdf")>
+    <InlineData("/WebReportsApp/JCMCDCreport.aspx", "All Judiciary, Department, and Miscellaneous Communications", "DC3,JC1,MC2", 0, "DC3_.pdf")>
+    <InlineData("/App/GMreport.aspx", "Governor's Messages", "GM501,GM502,GM503", 0, "GM501_.pdf")>
+    <InlineData("/App/SRreport.aspx", "Senate Resolutions Offered", "SR4,SR11", 1, "SR4_.htm")>
+    <InlineData("/App/HRreport.aspx", "House Resolutions Offered", "HR3,HR9", 1, "HR3_.htm")>
+    <InlineData("/App/SCRreport.aspx", "Senate Concurrent Resolutions Offered", "SCR1,SCR8", 1, "SCR1_.htm")>
+    <InlineData("/App/HCRreport.aspx", "House Concurrent Resolutions Offered", "HCR2,HCR6", 1, "HCR2_HD1_.htm")>
+    <InlineData("/App/JCMCDCreport.aspx", "All Judiciary, Department, and Miscellaneous Communications", "DC3,JC1,MC2", 1, "DC3_.htm")>
+    Public Sub PageListsItsMeasuresAndOpensTheFirstRowsFile(path As String, title As String, measures As String, image As Integer, file As String)
         Dim page = Html(path)
         AssertReport(page, title)
         For Each measure In measures.Split(","c)
             Assert.Contains(">" & measure & "<", page)
         Next
-        Assert.Equal(Bills & pdf, Location(ClickImage(path, page, 0)))
+        Assert.Equal(Bills & file, Location(ClickImage(path, page, image)))
     End Sub
 
     <Theory>
     <InlineData("/WebReportsApp/GMreport.aspx", "GM")>
+    <InlineData("/App/GMreport.aspx", "GM")>
     Public Sub ExportWritesTheMeasureColumnsAndJoinsTheStatus(path As String, name As String)
         Dim page = Html(path)
         Dim csv = Download(Press(path, page, "ExportButtonCSV"), name & ".csv")
