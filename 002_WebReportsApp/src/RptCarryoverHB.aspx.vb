@@ -20,7 +20,7 @@ Partial Public Class RptCarryoverHB
 
         ' SessionTitle
         SessionTitle.Text = WebConfigurationManager.AppSettings("SessionTitle")
-        ReportTitle.Text = "Senate Bills Carried Over from the " & WebConfigurationManager.AppSettings("SessionPrev")
+        ReportTitle.Text = "House Bills Carried Over from the " & WebConfigurationManager.AppSettings("SessionPrev")
 
     End Sub
 

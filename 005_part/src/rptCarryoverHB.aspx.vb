@@ -20,7 +20,7 @@ Partial Class RptCarryoverHB
         lblDateTime.Text = Report.DateTime()
         SessionTitle.Text = WebConfigurationManager.AppSettings.Item("SessionTitle")
         ' If SessionPrev is missing, it is joined as empty, leaving the title ending in "the ".
-        ReportTitle.Text = "Senate Bills Carried Over from the " + WebConfigurationManager.AppSettings.Item("SessionPrev")
+        ReportTitle.Text = "House Bills Carried Over from the " + WebConfigurationManager.AppSettings.Item("SessionPrev")
     End Sub
 
     Protected Sub ReportGridView_RowCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewCommandEventArgs) Handles ReportGridView.RowCommand

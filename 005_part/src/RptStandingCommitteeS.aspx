@@ -1,0 +1,65 @@
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="RptStandingCommitteeS.aspx.vb" Inherits="RptStandingCommitteeS" %>
+<!DOCTYPE html>
+<html>
+<head runat="server">
+  <title>Senate Committee Reports</title>
+  <link id="stylesheet" runat="server" rel="stylesheet" type="text/css" href="reports_style.css" />
+</head>
+<body>
+  <form id="form1" runat="server">
+    <asp:ScriptManager ID="ScriptManager1" runat="server" />
+    <h2><asp:Label ID="SessionTitle" runat="server" /></h2>
+    <h1><asp:Label ID="ReportTitle" runat="server" /></h1>
+    <asp:Button ID="ExportButton" runat="server" Text="Export to Excel" />
+    <asp:Button ID="ExportButtonCSV" runat="server" Text="Export to CSV" />
+    <asp:RadioButtonList ID="RadioButtonListChangeCSS" runat="server" AutoPostBack="True" RepeatDirection="Horizontal">
+      <asp:ListItem Value="Show" Selected="True">Show</asp:ListItem>
+      <asp:ListItem Value="Hide">Hide</asp:ListItem>
+    </asp:RadioButtonList>
+    <asp:UpdateProgress ID="UpdateProgress1" runat="server" AssociatedUpdatePanelID="UpdatePanel1">
+      <ProgressTemplate>Loading...</ProgressTemplate>
+    </asp:UpdateProgress>
+    <asp:ObjectDataSource ID="StandingCommitteeS" runat="server" TypeName="Webreports" SelectMethod="StandingCommitteeRpt">
+      <SelectParameters>
+        <%-- WebShared.Chamber.Senate: Mono converts only a number to the enum parameter --%>
+        <asp:Parameter Name="chamber" DefaultValue="1" />
+        <asp:Parameter Name="timeframe" DefaultValue="all" />
+      </SelectParameters>
+    </asp:ObjectDataSource>
+
+    <asp:UpdatePanel ID="UpdatePanel1" runat="server">
+      <ContentTemplate>
+        <asp:GridView ID="ReportGridView" runat="server" DataSourceID="StandingCommitteeS" DataKeyNames="p_key" AutoGenerateColumns="False">
+          <Columns>
+            <asp:TemplateField>
+              <HeaderTemplate><asp:Label ID="HeaderMeasure" runat="server" Text="Measure, Title, and Description" /></HeaderTemplate>
+              <ItemTemplate>
+                <asp:Label ID="LabelMeasure" runat="server" CssClass="measure" Text='<%# Eval("type") & Eval("number") %>' />
+                <asp:Label ID="LabelMeasureTitle" runat="server" Text='<%# Eval("measure_title") %>' />
+                <asp:Label ID="LabelReportTitle" runat="server" Text='<%# Eval("report_title") %>' />
+                <asp:Label ID="LabelDescription" runat="server" CssClass="description" Text='<%# Eval("description") %>' />
+              </ItemTemplate>
+            </asp:TemplateField>
+            <%-- RowDataBound rewrites Cells(3), so the report number is the fourth column --%>
+            <asp:ButtonField ButtonType="Image" CommandName="pdfLink" ImageUrl="images/pdf.gif" Text="PDF" HeaderText="PDF" />
+            <asp:ButtonField ButtonType="Image" CommandName="htmlLink" ImageUrl="images/html.gif" Text="HTML" HeaderText="HTML" />
+            <asp:TemplateField>
+              <HeaderTemplate><asp:Label ID="HeaderRptno" runat="server" Text="Committee Report" /></HeaderTemplate>
+              <ItemTemplate><asp:HyperLink ID="HyperLinkRptno" runat="server" Text='<%# Eval("rpt_no") %>' NavigateUrl='<%# System.Web.Configuration.WebConfigurationManager.AppSettings("WebsiteLink") & System.Web.Configuration.WebConfigurationManager.AppSettings("SessionLink") & System.Web.Configuration.WebConfigurationManager.AppSettings("CommRptLink") & Eval("stdcomm_filename") %>' /></ItemTemplate>
+            </asp:TemplateField>
+            <asp:TemplateField>
+              <HeaderTemplate><asp:Label ID="HeaderStatus" runat="server" Text="Current Status" /></HeaderTemplate>
+              <ItemTemplate>
+                <asp:Label ID="LabelChamber" runat="server" Text='<%# Eval("status_chamber") %>' />
+                <asp:Label ID="LabelStatusDate" runat="server" Text='<%# Eval("status_date", "{0:d}") %>' />
+                <asp:Label ID="LabelStatus" runat="server" Text='<%# Eval("status") %>' />
+              </ItemTemplate>
+            </asp:TemplateField>
+          </Columns>
+        </asp:GridView>
+      </ContentTemplate>
+    </asp:UpdatePanel>
+    <p><asp:Label ID="lblDateTime" runat="server" /></p>
+  </form>
+</body>
+</html>
