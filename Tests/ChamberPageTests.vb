@@ -1,14 +1,8 @@
-Imports System.Text.RegularExpressions
-
 ''' <summary>
 ''' The lists by chamber and timeframe of both editions (bills introduced and carried over,
 ''' crossovers, disagreements, committee reports), over HTTP against the running stack.
 ''' </summary>
 Public Class ChamberPageTests
-
-    Private Shared Function Measures(page As String) As String
-        Return String.Join(",", Regex.Matches(page, "class=""measure"">([^<]*)<").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
-    End Function
 
     <Theory>
     <InlineData("/WebReportsApp/RptIntroHB.aspx", "House Bills Introduced", "HB12,HB45,HB101,HB800,HB900", 0, "HB12_CD1_.pdf")>

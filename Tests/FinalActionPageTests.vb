@@ -30,10 +30,10 @@ Public Class FinalActionPageTests
     <InlineData("/App/RptToLegislature.aspx", "Reports to the Legislature", "DC3,GM502,JC1,MC2", 2, "GM502_.pdf")>
     <InlineData("/App/RptResosAdopted.aspx", "Resolutions Adopted", "HCR2,HR3,SCR1,SR4", 3, "HR3_.htm")>
     <InlineData("/App/RptPkg.aspx?pkg=2", "Package : Majority Package", "HB45", 0, "HB45_SD1_.pdf")>
-    Public Sub PageListsItsMeasuresAndOpensARowFile(path As String, title As String, measures As String, image As Integer, file As String)
+    Public Sub PageListsItsMeasuresAndOpensARowFile(path As String, title As String, list As String, image As Integer, file As String)
         Dim page = Html(path)
         AssertReport(page, title)
-        Assert.Equal(measures, String.Join(",", Regex.Matches(page, "class=""measure"">([^<]*)<").Cast(Of Match)().Select(Function(m) m.Groups(1).Value)))
+        Assert.Equal(list, Measures(page))
         Assert.Equal(Bills & file, Location(ClickImage(path, page, image)))
     End Sub
 

@@ -81,6 +81,11 @@ Public Module Web
         Return body
     End Function
 
+    ''' <summary>The measure labels of a list page's rows, in order, joined with commas.</summary>
+    Public Function Measures(page As String) As String
+        Return String.Join(",", Regex.Matches(page, "class=""measure"">([^<]*)<").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
+    End Function
+
     ''' <summary>Checks a report page's frame: its title, the session title and the generated-on footer.</summary>
     Public Sub AssertReport(page As String, title As String)
         Assert.Contains(title, page)
