@@ -28,10 +28,7 @@ Public Class ChamberPageTests
     <InlineData("/App/RptStandingCommitteeS.aspx", "Senate Committee Reports", "SB7,SB230,GM501,SCR1", 7, "SCR1_.htm")>
     <InlineData("/App/conferencecommittee.aspx", "Conference Committee Reports", "HB12,SB7", 2, "SB7_CD1_.pdf")>
     Public Sub PageListsItsMeasuresAndOpensARowFile(path As String, title As String, list As String, image As Integer, file As String)
-        Dim page = Html(path)
-        AssertReport(page, title)
-        Assert.Equal(list, Measures(page))
-        Assert.Equal(Bills & file, Location(ClickImage(path, page, image)))
+        AssertListOpensRowFile(path, title, list, image, file)
     End Sub
 
     ''' <summary>Report numbers above 20000 show as the rest with "-10": 20015 as 15-10, 20004 as 4-10.</summary>

@@ -31,10 +31,7 @@ Public Class FinalActionPageTests
     <InlineData("/App/RptResosAdopted.aspx", "Resolutions Adopted", "HCR2,HR3,SCR1,SR4", 3, "HR3_.htm")>
     <InlineData("/App/RptPkg.aspx?pkg=2", "Package : Majority Package", "HB45", 0, "HB45_SD1_.pdf")>
     Public Sub PageListsItsMeasuresAndOpensARowFile(path As String, title As String, list As String, image As Integer, file As String)
-        Dim page = Html(path)
-        AssertReport(page, title)
-        Assert.Equal(list, Measures(page))
-        Assert.Equal(Bills & file, Location(ClickImage(path, page, image)))
+        AssertListOpensRowFile(path, title, list, image, file)
     End Sub
 
     ''' <summary>Acts pages: act number first, then the measure, ... and the act's PDF last.</summary>

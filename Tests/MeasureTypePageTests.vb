@@ -16,12 +16,7 @@ Public Class MeasureTypePageTests
     <InlineData("/App/HCRreport.aspx", "House Concurrent Resolutions Offered", "HCR2,HCR6", 1, "HCR2_HD1_.htm")>
     <InlineData("/App/JCMCDCreport.aspx", "All Judiciary, Department, and Miscellaneous Communications", "DC3,JC1,MC2", 1, "DC3_.htm")>
     Public Sub PageListsItsMeasuresAndOpensTheFirstRowsFile(path As String, title As String, measures As String, image As Integer, file As String)
-        Dim page = Html(path)
-        AssertReport(page, title)
-        For Each measure In measures.Split(","c)
-            Assert.Contains(">" & measure & "<", page)
-        Next
-        Assert.Equal(Bills & file, Location(ClickImage(path, page, image)))
+        AssertListOpensRowFile(path, title, measures, image, file)
     End Sub
 
     <Theory>

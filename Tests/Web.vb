@@ -93,4 +93,12 @@ Public Module Web
         Assert.Contains("This report was generated on ", page)
     End Sub
 
+    ''' <summary>Checks a list page's frame and its measures in order, then clicks the index-th image of its grid and checks the file it redirects to.</summary>
+    Public Sub AssertListOpensRowFile(path As String, title As String, list As String, image As Integer, file As String)
+        Dim page = Html(path)
+        AssertReport(page, title)
+        Assert.Equal(list, Measures(page))
+        Assert.Equal(Bills & file, Location(ClickImage(path, page, image)))
+    End Sub
+
 End Module
