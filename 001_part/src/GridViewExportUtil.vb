@@ -105,6 +105,7 @@ Public Class GridViewExportUtil
         i = 0 ' to start with 0th column
 
         If Not gv.HeaderRow Is Nothing Then
+            PrepareControlForExport(gv.HeaderRow)
             Dim theItems As New ArrayList
             BreakItUp(gv.HeaderRow, theItems)
 
@@ -212,10 +213,11 @@ Public Class GridViewExportUtil
 
     ''' <summary>
     ''' Links become labels with the same text, so BreakItUp reads them. Image buttons and drop-down
-    ''' lists are removed and add no columns.
+    ''' lists are removed and add no columns. The controls are walked from the last one back, so a
+    ''' removal moves none of those still to come.
     ''' </summary>
     Private Shared Sub PrepareControlForExport(ByVal control As Control)
-        For i As Integer = 0 To control.Controls.Count - 1
+        For i As Integer = control.Controls.Count - 1 To 0 Step -1
 
             Dim current As Control = control.Controls(i)
             If TypeOf current Is LinkButton Then

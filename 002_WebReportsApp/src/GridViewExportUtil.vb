@@ -107,6 +107,7 @@ Public Class GridViewExportUtil
 
         Dim x = 0
         If Not gv.HeaderRow Is Nothing Then
+            PrepareControlForExport(gv.HeaderRow)
             Dim strArray = New ArrayList
             BreakItUp(gv.HeaderRow, strArray)
             Dim theRow As New TableRow
@@ -219,7 +220,9 @@ Public Class GridViewExportUtil
                 theControl.Controls.AddAt(i, aLabel)
                 aLabel.Dispose()
             ElseIf TypeOf current Is ImageButton Then
+                ' The next control moves down to i, so i stays where it is.
                 theControl.Controls.Remove(current)
+                i = i - 1
             ElseIf TypeOf current Is HyperLink Then
                 theControl.Controls.Remove(current)
                 Dim aLabel = New Label
@@ -228,6 +231,7 @@ Public Class GridViewExportUtil
                 aLabel.Dispose()
             ElseIf TypeOf current Is DropDownList Then
                 theControl.Controls.Remove(current)
+                i = i - 1
             ElseIf TypeOf current Is CheckBox Then
             End If
 

@@ -37,7 +37,8 @@
               <HeaderTemplate><asp:Label ID="HeaderMeasure" runat="server" Text="Measure" /></HeaderTemplate>
               <ItemTemplate>
                 <asp:LinkButton ID="LinkButtonMeasure" runat="server" CommandName="MeasureHtml" Text='<%# Eval("measure") %>' />
-                <asp:ImageButton ID="ImageButtonPdf" runat="server" CommandName="MeasurePDF" ImageUrl="images/pdf.gif" AlternateText="PDF" /></ItemTemplate>
+                <asp:ImageButton ID="ImageButtonPdf" runat="server" CommandName="MeasurePDF" ImageUrl="images/pdf.gif" AlternateText="PDF" />
+              </ItemTemplate>
             </asp:TemplateField>
             <asp:TemplateField>
               <HeaderTemplate><asp:Label ID="HeaderTitle" runat="server" Text="Title" /></HeaderTemplate>
@@ -47,7 +48,8 @@
               <HeaderTemplate><asp:Label ID="HeaderCommRpt" runat="server" Text="Committee Report" /></HeaderTemplate>
               <ItemTemplate>
                 <asp:LinkButton ID="LinkButtonCommRptHtml" runat="server" CommandName="CommRptHtml" Text='<%# Eval("commrpt_num") %>' />
-                <asp:ImageButton ID="LinkButtonCommRptPdf" runat="server" CommandName="CommRptPDF" ImageUrl="images/pdf.gif" AlternateText="PDF" /></ItemTemplate>
+                <asp:ImageButton ID="LinkButtonCommRptPdf" runat="server" CommandName="CommRptPDF" ImageUrl="images/pdf.gif" AlternateText="PDF" />
+              </ItemTemplate>
             </asp:TemplateField>
           </Columns>
         </asp:GridView>

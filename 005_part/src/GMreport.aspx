@@ -18,10 +18,9 @@
     <asp:ObjectDataSource ID="GMs" runat="server" TypeName="Webreports" SelectMethod="GMreport" />
     <asp:UpdatePanel ID="UpdatePanel1" runat="server">
       <ContentTemplate>
-        <asp:GridView ID="ReportGridView" runat="server" DataSourceID="GMs" DataKeyNames="p_key" AutoGenerateColumns="False">
+        <asp:GridView ID="ReportGridView" runat="server" DataSourceID="GMs" DataKeyNames="p_key" AutoGenerateColumns="False" AllowSorting="True">
           <Columns>
-            <asp:TemplateField>
-              <HeaderTemplate><asp:Label ID="HeaderMeasure" runat="server" Text="Measure, Title, and Description" /></HeaderTemplate>
+            <asp:TemplateField HeaderText="Measure, Title, and Description" SortExpression="number">
               <ItemTemplate>
                 <asp:Label ID="LabelMeasure" runat="server" CssClass="measure" Text='<%# Eval("type") & Eval("number") %>' />
                 <asp:Label ID="LabelMeasureTitle" runat="server" Text='<%# Eval("measure_title") %>' />
@@ -29,8 +28,7 @@
                 <asp:Label ID="LabelDescription" runat="server" CssClass="description" Text='<%# Eval("description") %>' />
               </ItemTemplate>
             </asp:TemplateField>
-            <asp:TemplateField>
-              <HeaderTemplate><asp:Label ID="HeaderStatus" runat="server" Text="Current Status" /></HeaderTemplate>
+            <asp:TemplateField HeaderText="Current Status" SortExpression="status_date">
               <ItemTemplate>
                 <asp:Label ID="LabelChamber" runat="server" Text='<%# Eval("status_chamber") %>' />
                 <asp:Label ID="LabelStatusDate" runat="server" Text='<%# Eval("status_date", "{0:d}") %>' />
