@@ -31,6 +31,14 @@ Public Class ChamberPageTests
         AssertListOpensRowFile(path, title, list, image, file)
     End Sub
 
+    ''' <summary>HB800 has no PDF or HTML file stored: its PDF image opens the bills folder.</summary>
+    <Theory>
+    <InlineData("/WebReportsApp/RptIntroHB.aspx")>
+    <InlineData("/App/RptIntroHB.aspx")>
+    Public Sub MeasureWithoutFilesOpensTheBillsFolder(path As String)
+        Assert.Equal(Bills, Location(ClickImage(path, Html(path), 6)))
+    End Sub
+
     ''' <summary>Report numbers above 20000 show as the rest with "-10": 20015 as 15-10, 20004 as 4-10.</summary>
     <Theory>
     <InlineData("/WebReportsApp/RptStandingCommitteeH.aspx", ">15-10</a>")>

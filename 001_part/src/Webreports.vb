@@ -98,10 +98,10 @@ Public Class Webreports
             ' and the exception reaches the caller.
             rdr.Read()
 
-            ' A NULL html_filename or pdf_filename cannot be cast to String, so the assignment
-            ' throws rather than storing Nothing.
-            _htmlfilename = rdr("html_filename")
-            _pdffilename = rdr("pdf_filename")
+            ' A NULL html_filename or pdf_filename gives an empty name.
+            _htmlfilename = rdr("html_filename").ToString
+            _pdffilename = rdr("pdf_filename").ToString
+            SetFilename = True
         Catch ex As Exception
             Throw ex
         Finally
@@ -143,6 +143,7 @@ Public Class Webreports
             If rdr("commrpt_pdf_filename") IsNot DBNull.Value Then
                 _commrptpdffilename = rdr("commrpt_pdf_filename")
             End If
+            SetFilenameDD = True
 
         Catch ex As Exception
             Throw ex

@@ -80,8 +80,7 @@ Public Class Webreports
 
     ''' <summary>
     ''' Reads only the first matching row. If no row matches, Read returns False and the Item access
-    ''' throws. A NULL column also throws, because it cannot be converted to String. The Boolean
-    ''' result is never assigned, so callers always get False.
+    ''' throws. A NULL column gives an empty name. True once the names are loaded.
     ''' </summary>
     Public Function SetFilename(pkey As Integer) As Boolean
 
@@ -93,8 +92,9 @@ Public Class Webreports
             conn.Open()
             Dim dr As SqlDataReader = cmd.ExecuteReader()
             dr.Read()
-            _htmlfilename = dr.Item("html_filename")
-            _pdffilename = dr.Item("pdf_filename")
+            _htmlfilename = dr.Item("html_filename").ToString
+            _pdffilename = dr.Item("pdf_filename").ToString
+            SetFilename = True
         Catch ex As Exception
             Throw ex
         Finally
@@ -128,6 +128,7 @@ Public Class Webreports
             If Not dr.Item("commrpt_pdf_filename") Is DBNull.Value Then
                 _commrptpdffilename = dr.Item("commrpt_pdf_filename")
             End If
+            SetFilenameDD = True
 
         Catch ex As Exception
             Throw ex
