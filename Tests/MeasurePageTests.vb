@@ -30,6 +30,11 @@ Public Class MeasurePageTests
         Assert.Contains("System.FormatException", response.Content.ReadAsStringAsync().Result)
     End Sub
 
+    <Fact>
+    Public Sub NoneTypeWithAnEmptyNumberOpensTheInfoBriefing()
+        Assert.Equal("/WebReportsApp/infobriefing.htm", Location(Request("/WebReportsApp/measure_indiv.aspx?billtype=None&billnumber=")))
+    End Sub
+
     <Theory>
     <InlineData("/WebReportsApp")>
     <InlineData("/App")>
@@ -58,6 +63,11 @@ Public Class MeasurePageTests
         form.Remove("CheckBoxResos")
         form("ButtonSubmit") = "Submit"
         Assert.Equal(app & "/RptDailyDocs.aspx?date=1/20/2027&bills=True&resos=False&other=True", Location(Request(path, form)))
+        ' A date that is no date stays on the page with the validator's message.
+        form("TextBoxDate") = "2/30/2027"
+        Dim refused = Request(path, form)
+        Assert.Equal(HttpStatusCode.OK, refused.StatusCode)
+        Assert.Contains("Enter the date as m/d/yyyy", refused.Content.ReadAsStringAsync().Result)
     End Sub
 
     <Theory>
@@ -91,8 +101,8 @@ Public Class MeasurePageTests
         Dim page = Html(app & "/RptInterimNotices.aspx")
         AssertReport(page, "Interim Hearing Notices")
         Assert.Contains("http://127.0.0.1:8330/session2027/hearingnotices/INTERIM_WTL_0810.PDF'>INTERIM_WTL_0810.PDF</a>", page)
-        ' GetPDFname swaps only an upper-case .HTM, then upper-cases the whole name.
-        Assert.Contains("http://127.0.0.1:8330/session2027/hearingnotices/INTERIM_AGR_0915.HTM'>INTERIM_AGR_0915.HTM</a>", page)
+        ' A lower-case .htm name also links to its PDF.
+        Assert.Contains("http://127.0.0.1:8330/session2027/hearingnotices/INTERIM_AGR_0915.PDF'>INTERIM_AGR_0915.PDF</a>", page)
         Assert.DoesNotContain("HEARING_FIN_TODAY", page)
     End Sub
 

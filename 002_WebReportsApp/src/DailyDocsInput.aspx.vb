@@ -4,9 +4,10 @@ Public Class DailyDocsInput
     Inherits System.Web.UI.Page
 
     Protected Sub ButtonSubmit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonSubmit.Click
-        ' CDate throws on text that isn't a date; the checkbox flags go into the query as True or
-        ' False.
-        Response.Redirect("RptDailyDocs.aspx?date=" & CDate(TextBoxDate.Text) & "&bills=" & CheckBoxBills.Checked & "&resos=" & CheckBoxResos.Checked & "&other=" & CheckBoxOther.Checked)
+        ' Text that isn't a date fails the validator, and an invalid page stays to show its message;
+        ' the checkbox flags go into the query as True or False.
+        If Not IsDate(TextBoxDate.Text) Then RegularExpressionValidator1.IsValid = False
+        If Page.IsValid Then Response.Redirect("RptDailyDocs.aspx?date=" & CDate(TextBoxDate.Text) & "&bills=" & CheckBoxBills.Checked & "&resos=" & CheckBoxResos.Checked & "&other=" & CheckBoxOther.Checked)
     End Sub
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

@@ -146,10 +146,11 @@ Partial Public Class RptDailyDocs
 
     ''' <summary>
     ''' This hides links for rows that have nothing to link to. Only a database NULL counts as
-    ''' missing, so an empty string still shows the link.
+    ''' missing, so an empty string still shows the link. Rows rebuilt from view state on a postback
+    ''' carry no data item and are left as they are.
     ''' </summary>
     Protected Sub ReportGridView_RowCreated(ByVal sender As Object, ByVal e As GridViewRowEventArgs) Handles ReportGridView.RowCreated
-        If e.Row.RowType = DataControlRowType.DataRow Then
+        If e.Row.RowType = DataControlRowType.DataRow AndAlso e.Row.DataItem IsNot Nothing Then
             Dim filename = DataBinder.Eval(e.Row.DataItem, "measure_filename")
             Dim commrpt = DataBinder.Eval(e.Row.DataItem, "commrpt_num")
             ' A measure with no file hides both its HTML link and its PDF image.

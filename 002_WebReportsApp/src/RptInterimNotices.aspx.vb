@@ -12,8 +12,8 @@ Partial Public Class RptInterimNotices
 
     Public Function GetPDFname(ByVal filename As String) As String
 
-        ' Replace is case-sensitive, so "a.HTM" gives "A.PDF" but "a.htm" gives "A.HTM".
-        GetPDFname = UCase(filename.Replace(".HTM", ".PDF"))
+        ' The name is upper-cased before the swap, so "a.htm" and "a.HTM" both give "A.PDF".
+        GetPDFname = UCase(filename).Replace(".HTM", ".PDF")
     End Function
 
 End Class

@@ -16,9 +16,8 @@ Partial Class Reports_measure_indiv
         Dim Type As String = Request.QueryString("billtype")
         Dim Number As String = Request.QueryString("billnumber")
 
-        ' Comparing the string to 0 converts it to a number, so a missing billnumber counts as 0;
-        ' And evaluates both sides.
-        If Type = "None" And Number = 0 Then
+        ' Val reads a missing, empty or non-numeric billnumber as 0; And evaluates both sides.
+        If Type = "None" And Val(Number) = 0 Then
             Response.Redirect("infobriefing.htm")
         End If
 

@@ -20,9 +20,11 @@ Public Class DailyDocsInput
 
     Protected Sub ButtonSubmit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonSubmit.Click
         ' CDate turns the typed text back into a date and back into text, so the query string
-        ' carries the date in the server's culture format. Text that is not a date makes CDate
-        ' throw before any redirect. Each checkbox is sent as True or False.
-        Response.Redirect("RptDailyDocs.aspx?date=" & CDate(TextBoxDate.Text) _
+        ' carries the date in the server's culture format. Text that is not a date fails the
+        ' validator, and an invalid page stays to show its message. Each checkbox is sent as True
+        ' or False.
+        If Not IsDate(TextBoxDate.Text) Then RegularExpressionValidator1.IsValid = False
+        If Page.IsValid Then Response.Redirect("RptDailyDocs.aspx?date=" & CDate(TextBoxDate.Text) _
         & "&bills=" & CheckBoxBills.Checked & "&resos=" & CheckBoxResos.Checked & "&other=" & CheckBoxOther.Checked)
     End Sub
 

@@ -140,8 +140,9 @@ Partial Class RptDailyDocs
     ''' </summary>
     Protected Sub ReportGridView_RowCreated(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles ReportGridView.RowCreated
 
-        ' Header, footer and pager rows carry no data item, so only data rows are checked.
-        If e.Row.RowType = DataControlRowType.DataRow Then
+        ' Header, footer and pager rows carry no data item, nor do data rows rebuilt from view state
+        ' on a postback, so only data rows being bound are checked.
+        If e.Row.RowType = DataControlRowType.DataRow AndAlso e.Row.DataItem IsNot Nothing Then
             Dim measure As Object = DataBinder.Eval(e.Row.DataItem, "measure_filename")
             Dim commrpt As Object = DataBinder.Eval(e.Row.DataItem, "commrpt_num")
 

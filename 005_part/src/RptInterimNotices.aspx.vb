@@ -21,14 +21,14 @@ Partial Class RptInterimNotices
     End Sub
 
     ''' <summary>
-    ''' Replace is case-sensitive and runs before UCase, so "a.HTM" gives "A.PDF" but "a.htm" gives
-    ''' "A.HTM". A null filename throws.
+    ''' UCase runs before the swap, so "a.htm" and "a.HTM" both give "A.PDF". A null filename gives
+    ''' "".
     ''' </summary>
     Function GetPDFname(ByVal filename As String) As String
         Dim pdfname As String
 
         pdfname = Nothing
-        pdfname = UCase(filename.Replace(".HTM", ".PDF"))
+        pdfname = UCase(filename).Replace(".HTM", ".PDF")
         Return pdfname
 
     End Function
