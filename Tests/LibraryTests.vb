@@ -1,4 +1,6 @@
 Imports System.Data.SqlClient
+Imports System.Globalization
+Imports System.Threading
 Imports Reporting
 Imports WebShared
 
@@ -87,7 +89,14 @@ Public Class LibraryTests
         notices.MeasureNotices = ""
         notices.CommNotice.Add("WAM")
         notices.CommNotice.Add("FIN")
-        Assert.Equal({"230"}, Column(notices.Generate(), "number"))
+        ' The date reaches the database the same on a server that writes dates day-first.
+        Dim culture = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("en-GB")
+        Try
+            Assert.Equal({"230"}, Column(notices.Generate(), "number"))
+        Finally
+            Thread.CurrentThread.CurrentCulture = culture
+        End Try
         Assert.EndsWith(" hearing notices for all House and Senate measures in WAM, FIN", notices.ReportHeading)
     End Sub
 
@@ -106,6 +115,9 @@ Public Class LibraryTests
         Dim all = branded.Generate()
         Assert.Equal(6, all.Tables(0).Rows.Count)
         Assert.Equal("WAM", all.Tables(0).Select("number = 12")(0)("LatestSenateRef"))
+        ' Outside ByConcurrence the legislator picks the conference notices of measures with that conferee.
+        branded.Legislator = "AKANA"
+        Assert.Equal({"12"}, Column(branded.Generate(), "number"))
     End Sub
 
     <Fact>

@@ -107,7 +107,8 @@ Public Class RptHearingNotice
                     _reportHeading = "Hearing notices"
                 Else
                     _reportHeading = _hearingDate.ToString("d") & " hearing notices"
-                    _queryWhereClauseList.Add("datediff(day, table_hearingnotice.timedate, '" & _hearingDate & "')=0")
+                    _queryWhereClauseList.Add("datediff(day, table_hearingnotice.timedate, @_hearingDate)=0")
+                    _sqlCommand.Parameters.AddWithValue("@_hearingDate", _hearingDate)
                 End If
             ' Any other value behaves like FutureAndPresent.
             Case Else
@@ -175,9 +176,14 @@ Public Class RptHearingNotice
         ' Add the _legsilator too if any exsist
         If _legislator <> "" Then
             ' The legislator is matched exactly on distinct_name. This filter also restricts
-            ' the report to conference notices.
+            ' the report to conference notices. Only ByConcurrence joins table_legislators; the
+            ' other reports keep the measures that have this legislator as a conferee.
             _reportHeading = _reportHeading & " for " & _legislator
-            _queryWhereClauseList.Add("table_legislators.distinct_name=@_legislator")
+            If _rptType = NoticeRptType.ByConcurrence Then
+                _queryWhereClauseList.Add("table_legislators.distinct_name=@_legislator")
+            Else
+                _queryWhereClauseList.Add("Table_HearingItems.p_key in (select table_confcomm.p_key from table_confcomm join table_legislators on table_legislators.leg_key = table_confcomm.leg_key where table_legislators.distinct_name=@_legislator)")
+            End If
             _sqlCommand.Parameters.AddWithValue("@_legislator", _legislator)
             _queryWhereClauseList.Add("table_hearingnotice.conf=1")
         End If
@@ -185,12 +191,10 @@ Public Class RptHearingNotice
 
         ' Add the where statement 
         Dim tempSqlCommand As String
-        ' When no condition was added, the query has no WHERE at all, and deleted items are
-        ' not filtered out either.
+        ' Deleted items are always left out, also when no other condition was added.
         If _queryWhereClauseList.Count = 0 Then
-            tempSqlCommand = ""
+            tempSqlCommand = " WHERE Table_HearingItems.Deleted=0"
         Else
-            ' Deleted=0 is added only alongside at least one other condition.
             tempSqlCommand = " WHERE Table_HearingItems.Deleted=0 AND "
             For Each _item In _queryWhereClauseList
                 tempSqlCommand = tempSqlCommand & _item & " AND "
