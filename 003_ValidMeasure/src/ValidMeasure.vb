@@ -51,23 +51,23 @@ Public Class ValidMeasure
           "SELECT p_key FROM Table_Measure WHERE type=@_type and number=@_number"
 
         ' Throws if "ReportsConnString" is missing from the config file.
-        Dim cnString As New SqlClient.SqlConnection(ConfigurationManager.ConnectionStrings("ReportsConnString").ConnectionString)
+        Dim connection As New SqlClient.SqlConnection(ConfigurationManager.ConnectionStrings("ReportsConnString").ConnectionString)
 
-        Dim customerCommand As New SqlClient.SqlCommand( _
-          queryString, cnString)
+        Dim measureCommand As New SqlClient.SqlCommand( _
+          queryString, connection)
 
-        customerCommand.Parameters.AddWithValue("@_type", type)
-        customerCommand.Parameters.AddWithValue("@_number", number)
+        measureCommand.Parameters.AddWithValue("@_type", type)
+        measureCommand.Parameters.AddWithValue("@_number", number)
 
         Try
-            cnString.Open()
+            connection.Open()
 
             Dim reader As _
             SqlClient.SqlDataReader = _
-            customerCommand.ExecuteReader()
+            measureCommand.ExecuteReader()
 
             If reader.Read() Then
-                _measureID = CInt(CStr(reader.Item("p_key")))
+                _measureID = CInt(reader.Item("p_key"))
             Else
                 ' Finally still closes the connection on this early return.
                 Return 0
@@ -78,7 +78,7 @@ Public Class ValidMeasure
             ' them apart.
             _measureID = 0
         Finally
-            cnString.Close()
+            connection.Close()
         End Try
 
         Return MeasureID
@@ -94,11 +94,11 @@ Public Class ValidMeasure
         Dim values_array() As String
         Dim b_number As Integer
         Dim b_type As String
-        Dim valid_message As String
+        Dim isValid As Boolean
         Dim returnvalue As Integer
 
-        valid_message = ValidBillno(Billno)
-        If valid_message = False Then
+        isValid = ValidBillno(Billno)
+        If isValid = False Then
             Return Nothing
         End If
 
