@@ -200,7 +200,7 @@ Public Class RptCommRptList
             Case WebShared.RptTimeframe.AllMeasures
                 _sqlSELECTQuery = "SELECT Table_CommRpt.rpt_no, vw_measure.*, dbo.stdcomm_filename(table_commrpt.commrpt_key) as stdcomm_filename, table_commrpt.conf_draftcomm,table_commrpt.hse_draftcomm, table_commrpt.sen_draftcomm FROM Table_CommRpt JOIN vw_measure ON vw_measure.p_key = Table_CommRpt.p_key " & _whereClause & "ORDER BY Table_CommRpt.rpt_no"
             Case Else
-                Throw (New InfoSystemException("RptCommRptList.Generate: RptTimeframe not set."))
+                Throw New InfoSystemException("RptCommRptList.Generate: RptTimeframe not set.")
         End Select
         _sqlCommand = New SqlCommand(_sqlSELECTQuery)
 

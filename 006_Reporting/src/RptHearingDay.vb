@@ -84,7 +84,7 @@ Public Class RptHearingDay
         Try
             Return WebShared.FillDataSet(_sqlCommand, "Hearings")
         Catch ex As Exception
-            Throw New InfoSystemException("RptHearingDay.Generate: error running query: " & Chr(13) & Chr(10) & ex.Message)
+            Throw New InfoSystemException("RptHearingDay.Generate: error running query: " & vbCrLf & ex.Message)
         Finally
             ' Runs whether FillDataSet returns or throws.
             _sqlCommand.Dispose()

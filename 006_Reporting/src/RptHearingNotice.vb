@@ -81,7 +81,7 @@ Public Class RptHearingNotice
     ''' </summary>
     Public Function Generate() As DataSet
         If _rptType = WebShared.NoticeRptType.Default Then _rptType = WebShared.NoticeRptType.ByCommittee
-        Dim _endSqlCommand As String
+        Dim _sqlQuery As String
         Dim _queryWhereClauseList As New ArrayList
         Dim _sqlCommand As New SqlCommand
         Dim _paramIndex As Integer = 0
@@ -173,7 +173,7 @@ Public Class RptHearingNotice
 
         End If
 
-        ' Add the _legsilator too if any exsist
+        ' Add the _legislator too if any exist
         If _legislator <> "" Then
             ' The legislator is matched exactly on distinct_name. This filter also restricts
             ' the report to conference notices. Only ByConcurrence joins table_legislators; the
@@ -190,29 +190,29 @@ Public Class RptHearingNotice
 
 
         ' Add the where statement 
-        Dim tempSqlCommand As String
+        Dim _whereClause As String
         ' Deleted items are always left out, also when no other condition was added.
         If _queryWhereClauseList.Count = 0 Then
-            tempSqlCommand = " WHERE Table_HearingItems.Deleted=0"
+            _whereClause = " WHERE Table_HearingItems.Deleted=0"
         Else
-            tempSqlCommand = " WHERE Table_HearingItems.Deleted=0 AND "
+            _whereClause = " WHERE Table_HearingItems.Deleted=0 AND "
             For Each _item In _queryWhereClauseList
-                tempSqlCommand = tempSqlCommand & _item & " AND "
+                _whereClause = _whereClause & _item & " AND "
             Next
-            tempSqlCommand = Left(tempSqlCommand, Len(tempSqlCommand) - 4)
+            _whereClause = Left(_whereClause, Len(_whereClause) - 4)
         End If
 
         ' Build the sql query 
-        _endSqlCommand = ""
+        _sqlQuery = ""
         ' ByConcurrence joins table_confcomm and table_legislators, so a measure appears once
         ' for each of its table_confcomm rows.
         Select Case _rptType
             Case NoticeRptType.ByCommittee
-                _endSqlCommand = "Select vw_measure.*, Table_HearingNotice.timedate, Table_HearingNotice.room, Table_HearingItems.comm, Table_HearingNotice.filename, Table_HearingItems.hse_drafthear, Table_HearingItems.sen_drafthear, Table_HearingItems.conf_drafthear FROM Table_HearingItems JOIN Table_HearingNotice on Table_HearingItems.notice_key = Table_HearingNotice.notice_key JOIN vw_Measure ON vw_Measure.p_key = Table_HearingItems.p_key" & tempSqlCommand & " ORDER BY vw_measure.type, vw_measure.number"
+                _sqlQuery = "Select vw_measure.*, Table_HearingNotice.timedate, Table_HearingNotice.room, Table_HearingItems.comm, Table_HearingNotice.filename, Table_HearingItems.hse_drafthear, Table_HearingItems.sen_drafthear, Table_HearingItems.conf_drafthear FROM Table_HearingItems JOIN Table_HearingNotice on Table_HearingItems.notice_key = Table_HearingNotice.notice_key JOIN vw_Measure ON vw_Measure.p_key = Table_HearingItems.p_key" & _whereClause & " ORDER BY vw_measure.type, vw_measure.number"
             Case NoticeRptType.ByConcurrence
-                _endSqlCommand = "select vw_measure.*, table_hearingitems.p_key, table_hearingitems.hearitem_key,  table_hearingnotice.timedate, table_hearingnotice.room, table_hearingnotice.filename, Table_ConfComm.chair_member, dbo.udf_ConfereesHouse(table_hearingitems.p_key) as HouseConferees, dbo.udf_ConfereesSenate(table_hearingitems.p_key) as SenateConferees, dbo.udf_LatestHRef(table_hearingitems.p_key) as LatestHouseRef, dbo.udf_LatestSRef(table_hearingitems.p_key) as LatestSenateRef from table_confcomm join table_legislators on table_legislators.leg_key = table_confcomm.leg_key join table_hearingitems on table_hearingitems.p_key=table_confcomm.p_key join table_hearingnotice on table_hearingnotice.notice_key = table_hearingitems.notice_key join vw_measure on vw_measure.p_key = table_confcomm.p_key" & tempSqlCommand & " ORDER BY vw_measure.type, vw_measure.number"
+                _sqlQuery = "select vw_measure.*, table_hearingitems.p_key, table_hearingitems.hearitem_key,  table_hearingnotice.timedate, table_hearingnotice.room, table_hearingnotice.filename, Table_ConfComm.chair_member, dbo.udf_ConfereesHouse(table_hearingitems.p_key) as HouseConferees, dbo.udf_ConfereesSenate(table_hearingitems.p_key) as SenateConferees, dbo.udf_LatestHRef(table_hearingitems.p_key) as LatestHouseRef, dbo.udf_LatestSRef(table_hearingitems.p_key) as LatestSenateRef from table_confcomm join table_legislators on table_legislators.leg_key = table_confcomm.leg_key join table_hearingitems on table_hearingitems.p_key=table_confcomm.p_key join table_hearingnotice on table_hearingnotice.notice_key = table_hearingitems.notice_key join vw_measure on vw_measure.p_key = table_confcomm.p_key" & _whereClause & " ORDER BY vw_measure.type, vw_measure.number"
             Case NoticeRptType.AllAndBranded
-                _endSqlCommand = "select vw_measure.*, table_hearingitems.p_key, table_hearingitems.hearitem_key, table_hearingnotice.timedate, table_hearingnotice.room, table_hearingnotice.filename, dbo.udf_ConfereesHouse(table_hearingitems.p_key) as HouseConferees, dbo.udf_ConfereesSenate(table_hearingitems.p_key) as SenateConferees, dbo.udf_LatestHRef(table_hearingitems.p_key) as LatestHouseRef, dbo.udf_LatestSRef(table_hearingitems.p_key) as LatestSenateRef from table_hearingitems join vw_measure on vw_measure.p_key = table_hearingitems.p_key join table_hearingnotice on table_hearingnotice.notice_key=table_hearingitems.notice_key" & tempSqlCommand & " ORDER BY vw_measure.type, vw_measure.number"
+                _sqlQuery = "select vw_measure.*, table_hearingitems.p_key, table_hearingitems.hearitem_key, table_hearingnotice.timedate, table_hearingnotice.room, table_hearingnotice.filename, dbo.udf_ConfereesHouse(table_hearingitems.p_key) as HouseConferees, dbo.udf_ConfereesSenate(table_hearingitems.p_key) as SenateConferees, dbo.udf_LatestHRef(table_hearingitems.p_key) as LatestHouseRef, dbo.udf_LatestSRef(table_hearingitems.p_key) as LatestSenateRef from table_hearingitems join vw_measure on vw_measure.p_key = table_hearingitems.p_key join table_hearingnotice on table_hearingnotice.notice_key=table_hearingitems.notice_key" & _whereClause & " ORDER BY vw_measure.type, vw_measure.number"
             Case Else
                 ' Default was already mapped above, so only values outside the three cases
                 ' reach this throw.
@@ -221,7 +221,7 @@ Public Class RptHearingNotice
 
 
         ' Parameters were added while the clauses were built; the command text is set last.
-        _sqlCommand.CommandText = _endSqlCommand
+        _sqlCommand.CommandText = _sqlQuery
         Return WebShared.FillDataSet(_sqlCommand, "Hearings")
 
     End Function

@@ -70,7 +70,7 @@ Public Class WebInfo
         Try
             Return FillDataSet(_sqlCommand, "Info")
         Catch ex As Exception
-            Throw New InfoSystemException("WebInfo.GetInfo: error filling dataset. " & Chr(13) & Chr(10) & ex.Message)
+            Throw New InfoSystemException("WebInfo.GetInfo: error filling dataset. " & vbCrLf & ex.Message)
         End Try
 
     End Function
@@ -89,7 +89,7 @@ Public Class WebInfo
         Try
             Return FillDataSet(_sqlCommand, "Status")
         Catch ex As Exception
-            Throw New InfoSystemException("WebInfo.GetStatus: error filling dataset. " & Chr(13) & Chr(10) & ex.Message)
+            Throw New InfoSystemException("WebInfo.GetStatus: error filling dataset. " & vbCrLf & ex.Message)
         End Try
 
     End Function
