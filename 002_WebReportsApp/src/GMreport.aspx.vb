@@ -1,5 +1,3 @@
-Imports Reporting.Webreports
-Imports Reporting.Webreports.WaysMeans
 Imports System.Web
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
@@ -32,11 +30,11 @@ Partial Public Class GMreport
             ' The row index applies to the current page's DataKeys, and the key must convert to a
             ' whole number.
             Dim index As Int32 = Convert.ToInt32(e.CommandArgument)
-            Dim valueI As Int32 = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
+            Dim measureKey As Int32 = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
 
             Dim PdfFileName As String
             Dim Report As New Webreports
-            Report.SetFilename(valueI)
+            Report.SetFilename(measureKey)
             PdfFileName = Report.PdfFileName
 
             ' Settings and file name are joined without separators. Only pdfLink is handled, so

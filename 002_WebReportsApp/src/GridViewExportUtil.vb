@@ -23,32 +23,27 @@ Public Class GridViewExportUtil
         HttpContext.Current.Response.AddHeader("content-disposition", String.Format("attachment; filename={0}", filename))
         HttpContext.Current.Response.ContentType = "text/csv"
 
-        Dim sw As New StringWriter()
-        Dim oTable As New Table
-        oTable.GridLines = gv.GridLines
-
-        Dim x = 0
         Dim strArray As ArrayList
         If Not gv.HeaderRow Is Nothing Then
             PrepareControlForExport(gv.HeaderRow)
             strArray = New ArrayList
             BreakItUp(gv.HeaderRow, strArray)
 
-            Dim s As New System.Text.StringBuilder
-            For Each Str As String In strArray
+            Dim headerLine As New System.Text.StringBuilder
+            For Each item As String In strArray
                 ' This one header stands for four columns, so it is written as four names. Export
                 ' makes the same split, so change both together.
-                If Str Like "Measure, Title, and Description" Then
-                    AddComma("Measure No.", s)
-                    AddComma("Measure Title", s)
-                    AddComma("Report Title", s)
-                    AddComma("Description", s)
+                If item Like "Measure, Title, and Description" Then
+                    AddComma("Measure No.", headerLine)
+                    AddComma("Measure Title", headerLine)
+                    AddComma("Report Title", headerLine)
+                    AddComma("Description", headerLine)
                 Else
-                    AddComma(Str, s)
+                    AddComma(item, headerLine)
                 End If
             Next
 
-            HttpContext.Current.Response.Write(s.ToString)
+            HttpContext.Current.Response.Write(headerLine.ToString)
             HttpContext.Current.Response.Write(Environment.NewLine)
         End If
 
@@ -58,21 +53,21 @@ Public Class GridViewExportUtil
             strArray = New ArrayList
             BreakItUp(gRow, strArray)
 
-            Dim s2 As New System.Text.StringBuilder
+            Dim rowLine As New System.Text.StringBuilder
             For i As Integer = 0 To strArray.Count - 1
-                Dim Str As String = Trim(strArray(i))
+                Dim item As String = Trim(strArray(i))
                 ' A lone "D", "S" or "H" label is joined with the next two labels into one field,
                 ' e.g. "S", "12", "Passed" becomes "S 12: Passed". Adding 2 to i skips the two
                 ' labels it used. Only the first of the three is trimmed.
-                If Str = "D" Or Str = "S" Or Str = "H" Then
-                    AddComma(Str & " " & strArray(i + 1) & ": " & strArray(i + 2), s2)
+                If item = "D" Or item = "S" Or item = "H" Then
+                    AddComma(item & " " & strArray(i + 1) & ": " & strArray(i + 2), rowLine)
                     i = i + 2
                 Else
-                    AddComma(Str, s2)
+                    AddComma(item, rowLine)
                 End If
             Next
 
-            HttpContext.Current.Response.Write(s2.ToString)
+            HttpContext.Current.Response.Write(rowLine.ToString)
             HttpContext.Current.Response.Write(Environment.NewLine)
 
         Next
@@ -111,29 +106,29 @@ Public Class GridViewExportUtil
             Dim strArray = New ArrayList
             BreakItUp(gv.HeaderRow, strArray)
             Dim theRow As New TableRow
-            For Each Str As String In strArray
+            For Each item As String In strArray
                 Dim theCell As New TableCell
-                If Str Like "Measure, Title, and Description" Then
+                If item Like "Measure, Title, and Description" Then
                     theCell.Text = "Measure No."
                 Else
-                    theCell.Text = Str
+                    theCell.Text = item
                 End If
                 theRow.Cells.Add(theCell)
                 ' This check also matches a header whose text is already "Measure No.", so that
                 ' header also gets the three extra columns added after it.
                 If theCell.Text = "Measure No." Then
                     For x = 1 To 3
-                        Dim _cell As New TableCell
+                        Dim extraCell As New TableCell
                         Select Case x
                             Case 1
-                                _cell.Text = "Measure Title"
+                                extraCell.Text = "Measure Title"
                             Case 2
-                                _cell.Text = "Report Title"
+                                extraCell.Text = "Report Title"
                             Case 3
-                                _cell.Text = "Description"
+                                extraCell.Text = "Description"
                         End Select
-                        theRow.Cells.Add(_cell)
-                        _cell.Dispose()
+                        theRow.Cells.Add(extraCell)
+                        extraCell.Dispose()
                     Next
 
                 End If
@@ -151,14 +146,14 @@ Public Class GridViewExportUtil
             Dim aRow As New TableRow
             For i As Integer = 0 To strArray.Count - 1
                 Dim aCell As New TableCell
-                Dim Str As String = Trim(strArray(i))
+                Dim item As String = Trim(strArray(i))
                 ' Uses the same three-label grouping as ExportCsv, so both formats give the same
                 ' cells.
-                If Str = "D" Or Str = "S" Or Str = "H" Then
-                    aCell.Text = Str & " " & strArray(i + 1) & ": " & strArray(i + 2)
+                If item = "D" Or item = "S" Or item = "H" Then
+                    aCell.Text = item & " " & strArray(i + 1) & ": " & strArray(i + 2)
                     i = i + 2
                 Else
-                    aCell.Text = Str
+                    aCell.Text = item
                 End If
                 aRow.Cells.Add(aCell)
                 aCell.Dispose()
@@ -171,10 +166,8 @@ Public Class GridViewExportUtil
         ' The footer row itself is added to the table, not its label text, so it keeps its own
         ' cell layout once its links are turned into labels.
         If Not gv.FooterRow Is Nothing Then
-            Dim aRow As New TableRow
             PrepareControlForExport(gv.FooterRow)
             theTable.Rows.Add(gv.FooterRow)
-            aRow.Dispose()
         End If
 
         ' render the table into the htmlwriter
@@ -192,7 +185,7 @@ Public Class GridViewExportUtil
     Private Shared Sub BreakItUp(theRow As Control, ByRef theArray As ArrayList)
         For q As Integer = 0 To theRow.Controls.Count - 1
             Dim anItem As Control = theRow.Controls(q)
-            If TypeOf (anItem) Is Label Then
+            If TypeOf anItem Is Label Then
                 theArray.Add(CType(anItem, Label).Text)
             End If
 
@@ -226,7 +219,7 @@ Public Class GridViewExportUtil
             ElseIf TypeOf current Is HyperLink Then
                 theControl.Controls.Remove(current)
                 Dim aLabel = New Label
-                aLabel.Text = (CType(current, HyperLink)).Text
+                aLabel.Text = CType(current, HyperLink).Text
                 theControl.Controls.AddAt(i, aLabel)
                 aLabel.Dispose()
             ElseIf TypeOf current Is DropDownList Then

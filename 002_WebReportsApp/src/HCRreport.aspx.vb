@@ -10,8 +10,8 @@ Partial Public Class HCRreport
 
         End If
 
-        Dim objPdf As Webreports = New Webreports()
-        lblDateTime.Text = objPdf.DateTime
+        Dim report As Webreports = New Webreports()
+        lblDateTime.Text = report.DateTime
         SessionTitle.Text = System.Web.Configuration.WebConfigurationManager.AppSettings("SessionTitle")
         ReportTitle.Text = "House Concurrent Resolutions Offered"
 
@@ -22,15 +22,15 @@ Partial Public Class HCRreport
 
         If e.CommandName.CompareTo("pdfLink") = 0 Then
 
-            ' CommandArgument carries the row index, which picks that row's data key, the status
-            ' ID the file name is built from.
+            ' CommandArgument carries the row index, which picks that row's data key, the measure
+            ' key the file name is built from.
             Dim index As Integer = Convert.ToInt32(e.CommandArgument)
-            Dim StatusID As Integer = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
 
 
-            Dim objPdf As Webreports = New Webreports()
-            objPdf.SetFilename(StatusID)
-            Dim FileName As String = objPdf.PdfFileName
+            Dim report As Webreports = New Webreports()
+            report.SetFilename(measureKey)
+            Dim FileName As String = report.PdfFileName
 
             ' The three settings are joined with nothing between them, so any separators must be
             ' in the settings themselves. Redirect ends the response, so the HTML branch below is
@@ -41,12 +41,12 @@ Partial Public Class HCRreport
 
         If e.CommandName.CompareTo("htmlLink") = 0 Then
 
-            Dim index As Integer = Convert.ToInt32((e.CommandArgument))
-            Dim StatusID As Integer = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
+            Dim index As Integer = Convert.ToInt32(e.CommandArgument)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
 
-            Dim objHtml As Webreports = New Webreports()
-            objHtml.SetFilename(StatusID)
-            Dim FileName As String = objHtml.HtmlFileName
+            Dim report As Webreports = New Webreports()
+            report.SetFilename(measureKey)
+            Dim FileName As String = report.HtmlFileName
 
             Response.Redirect(System.Web.Configuration.WebConfigurationManager.AppSettings("WebsiteLink") & System.Web.Configuration.WebConfigurationManager.AppSettings("SessionLink") & System.Web.Configuration.WebConfigurationManager.AppSettings("BillsLink") & FileName)
         End If

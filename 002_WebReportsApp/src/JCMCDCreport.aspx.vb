@@ -12,9 +12,9 @@ Partial Public Class JCMCDCreport
             ReportGridView.Sort("type,number", SortDirection.Ascending)
         End If
 
-        Dim reports1 As New Webreports
+        Dim report As New Webreports
         ' Set on every request, postbacks included.
-        lblDateTime.Text = reports1.DateTime()
+        lblDateTime.Text = report.DateTime()
 
         'this is to mark that this report is from this session
         SessionTitle.Text = WebConfigurationManager.AppSettings("SessionTitle")
@@ -31,9 +31,9 @@ Partial Public Class JCMCDCreport
             ' of that row must convert to an Integer.
             Dim filenumber As Integer = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
 
-            Dim reports1 As New Webreports
-            reports1.SetFilename(filenumber)
-            Dim pdffilename As String = reports1.PdfFileName
+            Dim report As New Webreports
+            report.SetFilename(filenumber)
+            Dim pdffilename As String = report.PdfFileName
 
             ' The three settings are joined with nothing between them, so each must carry its own
             ' slash. Redirect ends the response, so the htmlLink branch is not reached.
@@ -43,9 +43,9 @@ Partial Public Class JCMCDCreport
             Dim index As Integer = Convert.ToInt32(e.CommandArgument)
             Dim filenumber As Integer = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
 
-            Dim reports1 As New Webreports
-            reports1.SetFilename(filenumber)
-            Dim htmlfilename As String = reports1.HtmlFileName
+            Dim report As New Webreports
+            report.SetFilename(filenumber)
+            Dim htmlfilename As String = report.HtmlFileName
 
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") + WebConfigurationManager.AppSettings("SessionLink") + WebConfigurationManager.AppSettings("BillsLink") + htmlfilename)
         End If

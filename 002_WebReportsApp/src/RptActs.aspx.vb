@@ -5,8 +5,8 @@ Partial Class acts
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         'METHOD 1 - directly call the class and use the method
-        Dim x As New Webreports
-        lblDateTime.Text = x.DateTime
+        Dim report As New Webreports
+        lblDateTime.Text = report.DateTime
         SessionTitle.Text = WebConfigurationManager.AppSettings("SessionTitle")
         ReportTitle.Text = "List of Acts"
     End Sub
@@ -21,9 +21,9 @@ Partial Class acts
             ' CommandArgument carries the clicked row's index, which selects that row's data key.
             ' A non-numeric argument makes Convert.ToInt32 throw.
             Dim ID As Integer = Convert.ToInt32(ReportGridview.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim p As New Webreports
-            p.SetFilename(ID)
-            Dim Filename As String = p.PdfFileName
+            Dim report As New Webreports
+            report.SetFilename(ID)
+            Dim Filename As String = report.PdfFileName
             ' The three settings and the file name are joined with no separator, so each setting
             ' must carry its own slashes. Redirect ends the response here, so the htmlLink check
             ' below never runs after a pdfLink.
@@ -32,9 +32,9 @@ Partial Class acts
 
         If e.CommandName.CompareTo("htmlLink") = 0 Then
             Dim ID As Integer = Convert.ToInt32(ReportGridview.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim p As New Webreports
-            p.SetFilename(ID)
-            Dim Filename As String = p.HtmlFileName
+            Dim report As New Webreports
+            report.SetFilename(ID)
+            Dim Filename As String = report.HtmlFileName
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & WebConfigurationManager.AppSettings("BillsLink") & Filename)
         End If
 

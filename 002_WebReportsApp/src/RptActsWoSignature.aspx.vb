@@ -5,8 +5,8 @@ Partial Class RptActsWoSignature
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         'METHOD 1 - directly call the class and use the method
-        Dim x As New Webreports
-        lblDateTime.Text = x.DateTime
+        Dim report As New Webreports
+        lblDateTime.Text = report.DateTime
         SessionTitle.Text = WebConfigurationManager.AppSettings("SessionTitle")
         ReportTitle.Text = "Measures That Became Acts Without The Governor's Signature"
     End Sub
@@ -21,9 +21,9 @@ Partial Class RptActsWoSignature
             ' CommandArgument is the clicked row's index into DataKeys. A non-numeric argument
             ' makes Convert.ToInt32 throw before any redirect.
             Dim ID As Integer = Convert.ToInt32(ReportGridview.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim p As New Webreports
-            p.SetFilename(ID)
-            Dim Filename As String = p.PdfFileName
+            Dim report As New Webreports
+            report.SetFilename(ID)
+            Dim Filename As String = report.PdfFileName
             ' The settings and file name are concatenated as they are, so slashes must already be
             ' present in the configured values. Redirect ends the response, so the htmlLink branch
             ' is skipped after this one.
@@ -32,9 +32,9 @@ Partial Class RptActsWoSignature
 
         If e.CommandName.CompareTo("htmlLink") = 0 Then
             Dim ID As Integer = Convert.ToInt32(ReportGridview.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim p As New Webreports
-            p.SetFilename(ID)
-            Dim Filename As String = p.HtmlFileName
+            Dim report As New Webreports
+            report.SetFilename(ID)
+            Dim Filename As String = report.HtmlFileName
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & WebConfigurationManager.AppSettings("BillsLink") & Filename)
         End If
 

@@ -28,9 +28,9 @@ Partial Public Class RptCarryoverSB
         If (e.CommandName.CompareTo("pdfLink") = 0) Then
             ' CommandArgument is the row index on the current page, and DataKeys maps it to that
             ' row's key. A non-numeric argument throws.
-            Dim iRowNumber As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             Dim webrpt As Webreports = New Webreports
-            webrpt.SetFilename(iRowNumber)
+            webrpt.SetFilename(measureKey)
             Dim fileName As String = webrpt.PdfFileName
             ' The settings are joined with no separator, so each must supply its own slashes. This
             ' Redirect overload ends the response, so the htmlLink check is never reached.
@@ -38,9 +38,9 @@ Partial Public Class RptCarryoverSB
         End If
 
         If (e.CommandName.CompareTo("htmlLink") = 0) Then
-            Dim iRowNumber As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             Dim webrpt As Webreports = New Webreports
-            webrpt.SetFilename(iRowNumber)
+            webrpt.SetFilename(measureKey)
             Dim fileName As String = webrpt.HtmlFileName
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & WebConfigurationManager.AppSettings("BillsLink") & fileName)
         End If

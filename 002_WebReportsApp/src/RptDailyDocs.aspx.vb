@@ -10,8 +10,8 @@ Partial Public Class RptDailyDocs
         ' Turn off caching so every visit rebuilds the listing and the timestamp instead of
         ' showing a stored copy.
         Response.Cache.SetCacheability(HttpCacheability.NoCache)
-        Dim datime As Webreports = New Webreports
-        lblDateTime.Text = datime.DateTime()
+        Dim report As Webreports = New Webreports
+        lblDateTime.Text = report.DateTime()
         SessionTitle.Text = WebConfigurationManager.AppSettings("SessionTitle")
         ReportTitle.Text = "Daily Documents"
         ' The date comes straight from the query string, so it is HTML-encoded before it goes into
@@ -62,12 +62,12 @@ Partial Public Class RptDailyDocs
 
         If e.CommandName.CompareTo("CommRptHtml") = 0 Then
             ' The HTML command must come from a LinkButton, unlike the PDF command.
-            Dim clickedImage2 As LinkButton = CType(e.CommandSource, LinkButton)
+            Dim clickedLink2 As LinkButton = CType(e.CommandSource, LinkButton)
 
             ' Create a GridViewRow object from the cell in
             ' which the clicked image is contained. 
             Dim commRow2 As GridViewRow = _
-                CType(clickedImage2.BindingContainer, GridViewRow)
+                CType(clickedLink2.BindingContainer, GridViewRow)
 
             Dim contentID2 As String = _
                 ReportGridView.DataKeys(commRow2.RowIndex).Item(0).ToString()
@@ -155,14 +155,14 @@ Partial Public Class RptDailyDocs
             Dim commrpt = DataBinder.Eval(e.Row.DataItem, "commrpt_num")
             ' A measure with no file hides both its HTML link and its PDF image.
             If filename Is DBNull.Value Then
-                Dim lbtnMeasure = CType(e.Row.FindControl("LinkButtonMeasure"), Control)
-                Dim imagebtnPdf = CType(e.Row.FindControl("ImageButtonPdf"), Control)
+                Dim lbtnMeasure = e.Row.FindControl("LinkButtonMeasure")
+                Dim imagebtnPdf = e.Row.FindControl("ImageButtonPdf")
                 lbtnMeasure.Visible = False
                 imagebtnPdf.Visible = False
             End If
             ' A row with no committee report number hides only the PDF report link.
             If commrpt Is DBNull.Value Then
-                Dim lbtnCommrptPdf = CType(e.Row.FindControl("LinkButtonCommRptPdf"), Control)
+                Dim lbtnCommrptPdf = e.Row.FindControl("LinkButtonCommRptPdf")
                 lbtnCommrptPdf.Visible = False
             End If
         End If

@@ -12,8 +12,8 @@ Partial Public Class RptDisagreeH
         If Not Page.IsPostBack Then
             Me.ReportGridView.Sort("type,number", SortDirection.Ascending)
         End If
-        Dim datime As Webreports = New Webreports
-        lblDateTime.Text = datime.DateTime()
+        Dim report As Webreports = New Webreports
+        lblDateTime.Text = report.DateTime()
         SessionTitle.Text = WebConfigurationManager.AppSettings("SessionTitle")
         ReportTitle.Text = "House Measures with a Senate Draft Disagreed to by the House"
     End Sub

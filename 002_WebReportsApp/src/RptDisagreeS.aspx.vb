@@ -1,5 +1,3 @@
-Imports Reporting.Webreports
-Imports Reporting.Webreports.WaysMeans
 Imports System.Web
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
@@ -31,11 +29,11 @@ Partial Class RptDisagreeS
             Dim index As Int32 = Convert.ToInt32(e.CommandArgument)
             ' The command argument is the row's index within the current page, so it indexes
             ' DataKeys, and the key must convert to a whole number.
-            Dim valueI As Int32 = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
+            Dim measureKey As Int32 = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
 
             Dim PdfFileName As String
             Dim Report As New Webreports
-            Report.SetFilename(valueI)
+            Report.SetFilename(measureKey)
             PdfFileName = Report.PdfFileName
 
             ' The three settings and the file name are joined with nothing between them, so each
@@ -47,11 +45,11 @@ Partial Class RptDisagreeS
         If e.CommandName.CompareTo("htmlLink") = 0 Then
 
             Dim index As Int32 = Convert.ToInt32(e.CommandArgument)
-            Dim valueI As Int32 = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
+            Dim measureKey As Int32 = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
 
             Dim HtmlFileName As String
             Dim Report As New Webreports
-            Report.SetFilename(valueI)
+            Report.SetFilename(measureKey)
             HtmlFileName = Report.HtmlFileName
 
             Response.Redirect(System.Web.Configuration.WebConfigurationManager.AppSettings("WebsiteLink") & System.Web.Configuration.WebConfigurationManager.AppSettings("SessionLink") & System.Web.Configuration.WebConfigurationManager.AppSettings("BillsLink") & HtmlFileName)

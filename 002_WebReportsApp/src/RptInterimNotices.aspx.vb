@@ -3,8 +3,8 @@ Partial Public Class RptInterimNotices
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
-        Dim objPdf As Webreports = New Webreports()
-        lblDateTime.Text = objPdf.DateTime
+        Dim report As Webreports = New Webreports()
+        lblDateTime.Text = report.DateTime
         ReportTitle.Text = "Interim Hearing Notices"
 
     End Sub

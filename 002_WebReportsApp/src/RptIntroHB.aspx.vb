@@ -15,8 +15,8 @@ Partial Public Class RptIntroHB
         End If
 
         ' Display current time
-        Dim Opw As New Webreports
-        lblDateTime.Text = Opw.DateTime()
+        Dim report As New Webreports
+        lblDateTime.Text = report.DateTime()
 
         ' Display current session
         SessionTitle.Text = WebConfigurationManager.AppSettings("SessionTitle")
@@ -36,12 +36,12 @@ Partial Public Class RptIntroHB
             ' Retrieve the row index stored in the 
             ' CommandArgument property.
             id = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
-            Dim Opw As New Webreports
+            Dim report As New Webreports
             ' DataKeys turns the row index into the bill id that SetFilename uses to pick the file
             ' names.
-            Opw.SetFilename(id)
+            report.SetFilename(id)
             Dim pdfname As String
-            pdfname = Opw.PdfFileName
+            pdfname = report.PdfFileName
             ' The three settings and the file name are joined with no separator, so the settings
             ' must hold any slashes needed. Redirect ends the response, so the htmlLink check
             ' below never runs after this.
@@ -52,10 +52,10 @@ Partial Public Class RptIntroHB
             Dim id As Integer
             index = Convert.ToInt32(e.CommandArgument)
             id = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
-            Dim Opw As New Webreports
-            Opw.SetFilename(id)
+            Dim report As New Webreports
+            report.SetFilename(id)
             Dim htmlname As String
-            htmlname = Opw.HtmlFileName
+            htmlname = report.HtmlFileName
             ' This uses the same URL rule as the PDF link, with the name taken from HtmlFileName.
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") + WebConfigurationManager.AppSettings("SessionLink") + WebConfigurationManager.AppSettings("BillsLink") + htmlname)
         End If

@@ -16,8 +16,8 @@ Partial Public Class RptIntroSB
         End If
 
         ' Display current time
-        Dim Opw As New Webreports
-        lblDateTime.Text = Opw.DateTime()
+        Dim report As New Webreports
+        lblDateTime.Text = report.DateTime()
 
         ' Display current session
         SessionTitle.Text = WebConfigurationManager.AppSettings("SessionTitle")
@@ -38,12 +38,12 @@ Partial Public Class RptIntroSB
             ' Retrieve the row index stored in the 
             ' CommandArgument property.
             id = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
-            Dim Opw As New Webreports
+            Dim report As New Webreports
             ' The data key at the clicked row index is the bill id, and SetFilename turns it into
             ' the file names.
-            Opw.SetFilename(id)
+            report.SetFilename(id)
             Dim pdfname As String
-            pdfname = Opw.PdfFileName
+            pdfname = report.PdfFileName
             ' The settings and the file name are joined as they are, so the settings must supply
             ' the slashes. Redirect ends the response, so the htmlLink check is skipped after it.
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") + WebConfigurationManager.AppSettings("SessionLink") + WebConfigurationManager.AppSettings("BillsLink") + pdfname)
@@ -53,10 +53,10 @@ Partial Public Class RptIntroSB
             Dim id As Integer
             index = Convert.ToInt32(e.CommandArgument)
             id = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
-            Dim Opw As New Webreports
-            Opw.SetFilename(id)
+            Dim report As New Webreports
+            report.SetFilename(id)
             Dim htmlname As String
-            htmlname = Opw.HtmlFileName
+            htmlname = report.HtmlFileName
             ' This builds the same URL as the PDF link, but with the HTML file name.
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") + WebConfigurationManager.AppSettings("SessionLink") + WebConfigurationManager.AppSettings("BillsLink") + htmlname)
         End If

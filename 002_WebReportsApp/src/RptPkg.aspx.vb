@@ -23,8 +23,8 @@ Partial Public Class RptPkg
 
     Protected Sub lblDateTime_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblDateTime.Load
         ' control for displaying time
-        Dim xTimeAlt As Webreports = New Webreports
-        lblDateTime.Text = xTimeAlt.DateTime()
+        Dim report As Webreports = New Webreports
+        lblDateTime.Text = report.DateTime()
     End Sub
 
     Protected Sub ReportGridView_RowCommand(sender As Object, e As System.Web.UI.WebControls.GridViewCommandEventArgs) Handles ReportGridView.RowCommand
@@ -32,22 +32,22 @@ Partial Public Class RptPkg
         If e.CommandName.CompareTo("pdfLink") = 0 Then
             ' CommandArgument carries the row index, and that row's data key is the value passed
             ' to SetFilename.
-            Dim value As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim pdf As Webreports = New Webreports
-            pdf.SetFilename(value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            Dim report As Webreports = New Webreports
+            report.SetFilename(measureKey)
             Dim pdfToLoad As String
-            pdfToLoad = pdf.PdfFileName
+            pdfToLoad = report.PdfFileName
             ' The three settings and the file name are joined with no separator added, so each
             ' setting must end where the next begins. Redirect ends the request, so the html check
             ' below is not reached.
             Response.Redirect(WebConfigurationManager.AppSettings.Item("WebsiteLink") & WebConfigurationManager.AppSettings.Item("SessionLink") & WebConfigurationManager.AppSettings.Item("BillsLink") & pdfToLoad)
         End If
         If e.CommandName.CompareTo("htmlLink") = 0 Then
-            Dim value As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim htmlpdf As Webreports = New Webreports
-            htmlpdf.SetFilename(value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            Dim report As Webreports = New Webreports
+            report.SetFilename(measureKey)
             Dim htmlToLoad As String
-            htmlToLoad = htmlpdf.HtmlFileName
+            htmlToLoad = report.HtmlFileName
             Response.Redirect(WebConfigurationManager.AppSettings.Item("WebsiteLink") & WebConfigurationManager.AppSettings.Item("SessionLink") & WebConfigurationManager.AppSettings.Item("BillsLink") & htmlToLoad)
         End If
     End Sub

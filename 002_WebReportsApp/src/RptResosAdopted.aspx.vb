@@ -11,8 +11,8 @@ Partial Public Class RptResosAdopted
             ReportGridView.Sort("type,number", SortDirection.Ascending)
         End If
 
-        Dim xTimeAlt As Webreports = New Webreports
-        lblDateTime.Text = xTimeAlt.DateTime()
+        Dim report As Webreports = New Webreports
+        lblDateTime.Text = report.DateTime()
 
         ' retrieve Web.config params for display
         SessionTitle.Text = WebConfigurationManager.AppSettings.Item("SessionTitle")
@@ -26,22 +26,22 @@ Partial Public Class RptResosAdopted
         If e.CommandName.CompareTo("pdfLink") = 0 Then
             ' CommandArgument is the row index into DataKeys, and that key is the value passed to
             ' SetFilename.
-            Dim value As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim pdf As Webreports = New Webreports
-            pdf.SetFilename(value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            Dim report As Webreports = New Webreports
+            report.SetFilename(measureKey)
             Dim pdfToLoad As String
-            pdfToLoad = pdf.PdfFileName
+            pdfToLoad = report.PdfFileName
             ' The settings are joined without separators, so they must carry their own slashes.
             ' Redirect ends the request, so the html check below is skipped.
             Response.Redirect(WebConfigurationManager.AppSettings.Item("WebsiteLink") & WebConfigurationManager.AppSettings.Item("SessionLink") & WebConfigurationManager.AppSettings.Item("BillsLink") & pdfToLoad)
 
         End If
         If e.CommandName.CompareTo("htmlLink") = 0 Then
-            Dim value As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim htmlpdf As Webreports = New Webreports
-            htmlpdf.SetFilename(value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            Dim report As Webreports = New Webreports
+            report.SetFilename(measureKey)
             Dim htmlToLoad As String
-            htmlToLoad = htmlpdf.HtmlFileName
+            htmlToLoad = report.HtmlFileName
             Response.Redirect(WebConfigurationManager.AppSettings.Item("WebsiteLink") & WebConfigurationManager.AppSettings.Item("SessionLink") & WebConfigurationManager.AppSettings.Item("BillsLink") & htmlToLoad)
         End If
     End Sub

@@ -11,8 +11,8 @@ Public Class RptStandingCommitteeH
         End If
 
         ' display date time on webpage
-        Dim dateTime As Webreports = New Webreports  ' datetime form shared global library
-        Me.lblDateTime.Text = dateTime.DateTime()
+        Dim report As Webreports = New Webreports  ' datetime form shared global library
+        Me.lblDateTime.Text = report.DateTime()
 
         Me.SessionTitle.Text = System.Web.Configuration.WebConfigurationManager.AppSettings("SessionTitle")
         Me.ReportTitle.Text = "House Committee Reports"
@@ -74,15 +74,15 @@ Public Class RptStandingCommitteeH
 
         If e.Row.RowType = DataControlRowType.DataRow Then
             ' Retrieve the system ID from the DataRow.
-            Dim resolutionfilenumber As Integer = Convert.ToInt32(DataBinder.Eval(e.Row.DataItem, "rpt_no"))
+            Dim rptNo As Integer = Convert.ToInt32(DataBinder.Eval(e.Row.DataItem, "rpt_no"))
 
             ' Report numbers above 20000 are shown as the number less 20000 with "-10" appended,
             ' so 20015 shows as "15-10". Only the link text changes, not its target.
-            If (resolutionfilenumber > 20000) Then
+            If (rptNo > 20000) Then
                 ' The row template must hold a HyperLink with this ID, or the cast yields Nothing
                 ' and the next line throws.
-                Dim linkButton As HyperLink = CType(e.Row.FindControl("HyperLinkRptno"), HyperLink)
-                linkButton.Text = CStr(resolutionfilenumber - 20000) + "-10"
+                Dim hyperLinkRptno As HyperLink = CType(e.Row.FindControl("HyperLinkRptno"), HyperLink)
+                hyperLinkRptno.Text = CStr(rptNo - 20000) + "-10"
             End If
 
         End If

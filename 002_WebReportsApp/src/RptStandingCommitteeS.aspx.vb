@@ -12,8 +12,8 @@ Public Class RptStandingCommitteeS
         End If
 
         ' display date time on webpage
-        Dim dateTime As Webreports = New Webreports  ' datetime form shared global library
-        Me.lblDateTime.Text = dateTime.DateTime()
+        Dim report As Webreports = New Webreports  ' datetime form shared global library
+        Me.lblDateTime.Text = report.DateTime()
 
         Me.SessionTitle.Text = System.Web.Configuration.WebConfigurationManager.AppSettings("SessionTitle")
         Me.ReportTitle.Text = "Senate Committee Reports"
@@ -75,15 +75,15 @@ Public Class RptStandingCommitteeS
 
         If e.Row.RowType = DataControlRowType.DataRow Then
             ' Retrieve the system ID from the DataRow.
-            Dim resolutionfilenumber As Integer = Convert.ToInt32(DataBinder.Eval(e.Row.DataItem, "rpt_no"))
+            Dim rptNo As Integer = Convert.ToInt32(DataBinder.Eval(e.Row.DataItem, "rpt_no"))
 
             ' Report numbers above 20000 are shown as the number less 20000 with "-10" appended,
             ' so 20015 shows as "15-10".
-            If (resolutionfilenumber > 20000) Then
+            If (rptNo > 20000) Then
 
                 ' Cells(3) is the fourth column by position. Reordering the grid's columns makes
                 ' this overwrite a different cell.
-                e.Row.Cells(3).Text = CStr(resolutionfilenumber - 20000) + "-10"
+                e.Row.Cells(3).Text = CStr(rptNo - 20000) + "-10"
             End If
 
         End If

@@ -3,7 +3,6 @@ Imports System.Web
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports System.Web.UI.WebControls.WebControl
-Imports WebShared.ValidMeasure
 
 Imports System.IO
 Imports System.Web.Configuration
@@ -21,8 +20,8 @@ Partial Class RptToLegislature
             ReportGridView.Sort("type,number", SortDirection.Ascending)
         End If
 
-        Dim oApplication As New Webreports()
-        lblDateTime.Text = oApplication.DateTime()
+        Dim report As New Webreports()
+        lblDateTime.Text = report.DateTime()
 
         ' Sets the value for the SessionTitle Label using AppSettings from web.config
         SessionTitle.Text = WebConfigurationManager.AppSettings("SessionTitle")

@@ -3,7 +3,6 @@ Imports System.Web
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports System.Web.UI.WebControls.WebControl
-Imports WebShared.ValidMeasure
 
 Imports System.IO
 Imports System.Web.Configuration
@@ -21,9 +20,9 @@ Partial Class veto
         End If
 
         ' Populate the DateTime Label with the DateTime from the database
-        Dim oApplication As New Webreports()
+        Dim report As New Webreports()
         ' This runs on every request, so each postback refreshes the label.
-        lblDateTime.Text = oApplication.DateTime()
+        lblDateTime.Text = report.DateTime()
 
         ' Sets the value for the SessionTitle Label using AppSettings from web.config
         SessionTitle.Text = WebConfigurationManager.AppSettings("SessionTitle")

@@ -56,9 +56,9 @@ Partial Public Class SCRreport
             Dim id As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
 
             ' Find the filename for this document
-            Dim webrep2 As New Webreports
-            webrep2.SetFilename(id)
-            Dim fname As String = webrep2.HtmlFileName
+            Dim webrep As New Webreports
+            webrep.SetFilename(id)
+            Dim fname As String = webrep.HtmlFileName
 
             Response.Redirect(System.Web.Configuration.WebConfigurationManager.AppSettings("WebsiteLink") + System.Web.Configuration.WebConfigurationManager.AppSettings("SessionLink") + System.Web.Configuration.WebConfigurationManager.AppSettings("BillsLink") + fname)
         End If

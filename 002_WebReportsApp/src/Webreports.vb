@@ -142,18 +142,18 @@ Public Class Webreports
     ''' string in the current culture's format.
     ''' </summary>
     Public Function DateTime() As String
-        Dim s As String = DateValue(Now).ToString("MMM dd, yyyy")
-        Dim t As Date = TimeOfDay
-        Return "This report was generated on " & s & " at " & t
+        Dim datestring As String = DateValue(Now).ToString("MMM dd, yyyy")
+        Dim timestring As Date = TimeOfDay
+        Return "This report was generated on " & datestring & " at " & timestring
     End Function
 
     Public Function GetBillInfo(BillType As String, BillNumber As Integer) As System.Data.DataSet
 
-        Dim foo As New Reporting.WebInfo
-        foo.BillType = BillType
-        foo.Number = BillNumber
+        Dim info As New Reporting.WebInfo
+        info.BillType = BillType
+        info.Number = BillNumber
 
-        Return foo.GetInfo()
+        Return info.GetInfo()
     End Function
 
     ''' <summary>
@@ -162,12 +162,12 @@ Public Class Webreports
     ''' </summary>
     Public Function GetBillStatus(BillType As String, BillNumber As Integer) As System.Data.DataSet
 
-        Dim foo As New Reporting.WebInfo
-        foo.BillType = BillType
-        foo.Number = BillNumber
+        Dim info As New Reporting.WebInfo
+        info.BillType = BillType
+        info.Number = BillNumber
 
         Try
-            Return foo.GetStatus()
+            Return info.GetStatus()
         Catch ex As Exception
             Return Nothing
         End Try
@@ -175,17 +175,17 @@ Public Class Webreports
 
     Public Function getIntroducer(BillType As String, BillNumber As Integer) As System.Data.DataSet
 
-        Dim foo As New Reporting.WebInfo
-        foo.BillType = BillType
-        foo.Number = BillNumber
+        Dim info As New Reporting.WebInfo
+        info.BillType = BillType
+        info.Number = BillNumber
         ' A bill that does not exist gives Nothing, and no query is run.
-        If foo.Exists = False Then
+        If info.Exists = False Then
             Return Nothing
         Else
 
             Dim strSQL As String = "SELECT dbo.introstring(@pkey) as introString"
             Dim cmd As SqlCommand = New SqlCommand(strSQL)
-            cmd.Parameters.AddWithValue("@pkey", foo.MeasureID)
+            cmd.Parameters.AddWithValue("@pkey", info.MeasureID)
 
             Return WebShared.WebShared.FillDataSet(cmd, "Introstring")
 
@@ -328,19 +328,19 @@ Public Class Webreports
         'takes one parameter
         'timeframe: "all" or "recent"
 
-        Dim v As String
+        Dim view As String
         ' Only "all" and "recent" are handled. Any other value leaves the view name empty, so the
         ' statement has no table and the query fails.
         Select Case timeframe
             Case "all"
-                v = "vw_rpt1stCrossover01"
+                view = "vw_rpt1stCrossover01"
             Case "recent"
-                v = "vw_rpt1stCrossover01Active"
+                view = "vw_rpt1stCrossover01Active"
             Case Else
-                v = ""
+                view = ""
         End Select
 
-        Dim strsql As String = "SELECT * FROM " & v & " WHERE type not in ('SR', 'HR', 'SCR', 'HCR') order by type, number"
+        Dim strsql As String = "SELECT * FROM " & view & " WHERE type not in ('SR', 'HR', 'SCR', 'HCR') order by type, number"
         Dim cmd As SqlCommand = New SqlCommand(strsql)
 
         Return WebShared.WebShared.FillDataSet(cmd, "PassedFirstX")
@@ -394,34 +394,34 @@ Public Class Webreports
 
     Public Function ConferenceCommitteeReport() As System.Data.DataSet
 
-        Dim foo As New Reporting.RptCommRptList
-        foo.RptType = WebShared.CommRptListType.ConferenceCommitteeReports
-        foo.RptOnBills = True
-        foo.RptOnResos = False
+        Dim report As New Reporting.RptCommRptList
+        report.RptType = WebShared.CommRptListType.ConferenceCommitteeReports
+        report.RptOnBills = True
+        report.RptOnResos = False
 
-        Return foo.Generate
+        Return report.Generate
 
     End Function
 
     Public Function StandingCommitteeRpt(chamber As WebShared.Chamber, timeframe As String) As System.Data.DataSet
 
-        Dim foo As New Reporting.RptCommRptList
+        Dim report As New Reporting.RptCommRptList
 
         ' This method takes "current" rather than "recent". Any other value leaves RptTimeframe at
         ' the report object's default.
         Select Case timeframe
             Case "all"
-                foo.RptTimeframe = WebShared.RptTimeframe.AllMeasures
+                report.RptTimeframe = WebShared.RptTimeframe.AllMeasures
             Case "current"
-                foo.RptTimeframe = WebShared.RptTimeframe.ActiveMeasures
+                report.RptTimeframe = WebShared.RptTimeframe.ActiveMeasures
         End Select
-        foo.RptChamber = chamber
-        foo.RptOnBills = True
-        foo.RptOnResos = True
-        foo.RptOnConcResos = True
-        foo.RptOnAdvCons = True
+        report.RptChamber = chamber
+        report.RptOnBills = True
+        report.RptOnResos = True
+        report.RptOnConcResos = True
+        report.RptOnAdvCons = True
 
-        Return foo.Generate
+        Return report.Generate
 
     End Function
 
@@ -439,17 +439,17 @@ Public Class Webreports
                 listTable = ""
         End Select
 
-        Dim cham As String
+        Dim billtype As String
         ' Any other chamber gives IN (''), which matches only rows whose type is empty.
         Select Case chamber
             Case "senate"
-                cham = "SB"
+                billtype = "SB"
             Case "house"
-                cham = "HB"
+                billtype = "HB"
             Case Else
-                cham = ""
+                billtype = ""
         End Select
-        Dim strsql As String = "SELECT * FROM " & listTable & " WHERE type IN ('" & cham & "')"
+        Dim strsql As String = "SELECT * FROM " & listTable & " WHERE type IN ('" & billtype & "')"
         Dim cmd As SqlCommand = New SqlCommand(strsql)
 
         Return WebShared.WebShared.FillDataSet(cmd, "Billintro")

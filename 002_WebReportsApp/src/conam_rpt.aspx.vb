@@ -35,10 +35,10 @@ Partial Public Class More_Reports_conam_rpt
         Dim pFileName As String
 
         If (e.CommandName.CompareTo("pdfLink") = 0) Then
-            Dim rptno As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             Dim webr As New Webreports
 
-            webr.SetFilename(rptno)
+            webr.SetFilename(measureKey)
 
             pFileName = webr.PdfFileName
 
@@ -50,10 +50,10 @@ Partial Public Class More_Reports_conam_rpt
         Dim hFileName As String
 
         If (e.CommandName.CompareTo("htmlLink") = 0) Then
-            Dim rptno As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             Dim webr As New Webreports
 
-            webr.SetFilename(rptno)
+            webr.SetFilename(measureKey)
 
             hFileName = webr.HtmlFileName
 

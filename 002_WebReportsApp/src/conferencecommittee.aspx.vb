@@ -40,10 +40,10 @@ Partial Public Class conferencecommittee
         Dim pFileName As String
 
         If (e.CommandName.CompareTo("pdfLink") = 0) Then
-            Dim rptno As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             Dim webr As New Webreports
 
-            webr.SetFilename(rptno)
+            webr.SetFilename(measureKey)
 
             pFileName = webr.PdfFileName
 
@@ -53,10 +53,10 @@ Partial Public Class conferencecommittee
         Dim hFileName As String
 
         If (e.CommandName.CompareTo("htmlLink") = 0) Then
-            Dim rptno As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             Dim webr As New Webreports
 
-            webr.SetFilename(rptno)
+            webr.SetFilename(measureKey)
 
             hFileName = webr.HtmlFileName
 

@@ -33,9 +33,9 @@ Partial Public Class intenttoveto
 
             ' CommandArgument holds the row index, so DataKeys gives that row's key. A key that is
             ' not numeric throws here.
-            Dim fID As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             Dim web As New WebReportsApp.Webreports
-            web.SetFilename(fID)
+            web.SetFilename(measureKey)
             Dim pdfName As String = web.PdfFileName
             ' The three settings are joined with no separator, so each must supply its own
             ' slashes. Redirect ends the response, so the html check below does not run.
@@ -43,9 +43,9 @@ Partial Public Class intenttoveto
         End If
 
         If (e.CommandName.CompareTo("htmlLink") = 0) Then
-            Dim rowID As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             Dim web As New WebReportsApp.Webreports
-            web.SetFilename(rowID)
+            web.SetFilename(measureKey)
             Dim htmlName As String = web.HtmlFileName
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") + WebConfigurationManager.AppSettings("SessionLink") + WebConfigurationManager.AppSettings("BillsLink") + htmlName)
         End If
