@@ -21,15 +21,15 @@ Partial Public Class GMreport
     Protected Sub ReportGridView_RowCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewCommandEventArgs) Handles ReportGridView.RowCommand
 
         If e.CommandName.CompareTo("pdfLink") = 0 Then
-            Dim indexFilename As Integer
+            Dim measureKey As Integer
             Dim Filename As String
 
-            ' CommandArgument carries the row index. That row's data key is the report index
+            ' CommandArgument carries the row index. That row's data key is the measure key
             ' passed to SetFilename.
-            indexFilename = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            measureKey = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             Dim Report As New Webreports
 
-            Report.SetFilename(indexFilename)
+            Report.SetFilename(measureKey)
             Filename = Report.PdfFileName
 
             ' The three settings and the file name are joined with no separator added, so any

@@ -25,27 +25,27 @@ Partial Class HCRreport
     Protected Sub ReportGridView_RowCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewCommandEventArgs) Handles ReportGridView.RowCommand
         'this routine runs when a lnklink control is clicked
         'from either type of viewport
-        Dim strLOCfilename As String
+        Dim fileName As String
         ' Sort and page commands also arrive here with a non-numeric argument. Only exact,
         ' case-sensitive matches reach the conversion.
         If e.CommandName.CompareTo("pdfLink") = 0 Then
             ' The argument is the row index within the current page. The row's first key must be
             ' an integer.
-            Dim tmppdfnum As Integer = Convert.ToInt32(Me.ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim tmppdf As New Webreports
-            tmppdf.SetFilename(tmppdfnum)
-            strLOCfilename = tmppdf.PdfFileName
+            Dim measureKey As Integer = Convert.ToInt32(Me.ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            Dim report As New Webreports
+            report.SetFilename(measureKey)
+            fileName = report.PdfFileName
             ' The three settings are concatenated as is, so slashes must be in the values.
             ' Redirect ends the response here.
-            Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & WebConfigurationManager.AppSettings("BillsLink") & strLOCfilename)
+            Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & WebConfigurationManager.AppSettings("BillsLink") & fileName)
         End If 'PdfLink
 
         If e.CommandName.CompareTo("htmlLink") = 0 Then
-            Dim tmphtmlnum As Integer = Convert.ToInt32(Me.ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim tmphtml As New Webreports
-            tmphtml.SetFilename(tmphtmlnum)
-            strLOCfilename = tmphtml.HtmlFileName
-            Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & WebConfigurationManager.AppSettings("BillsLink") & strLOCfilename)
+            Dim measureKey As Integer = Convert.ToInt32(Me.ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            Dim report As New Webreports
+            report.SetFilename(measureKey)
+            fileName = report.HtmlFileName
+            Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & WebConfigurationManager.AppSettings("BillsLink") & fileName)
         End If 'HtmlLink
 
     End Sub

@@ -28,12 +28,12 @@ Partial Class HRreport
             ' property to an Integer.
             Dim index As Integer = Convert.ToInt32(e.CommandArgument)
             ' CommandArgument carries the clicked row's index, which selects that row's key in
-            ' DataKeys. The key is the report number passed to SetFilename.
-            Dim report_num As Integer = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
+            ' DataKeys. The key is the measure key passed to SetFilename.
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
 
             Dim report As New Webreports
 
-            report.SetFilename(report_num)
+            report.SetFilename(measureKey)
 
             Dim Filename As String = report.PdfFileName
             ' Resolution files in both formats are always served from the bills path, and Redirect
@@ -48,11 +48,11 @@ Partial Class HRreport
             ' Convert the row index stored in the CommandArgument
             ' property to an Integer.
             Dim index As Integer = Convert.ToInt32(e.CommandArgument)
-            Dim report_num As Integer = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
 
             Dim report As New Webreports
 
-            report.SetFilename(report_num)
+            report.SetFilename(measureKey)
 
 
             Dim Filename As String = report.HtmlFileName

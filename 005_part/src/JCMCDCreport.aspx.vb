@@ -25,27 +25,27 @@ Partial Class JCMCDCreport
     Protected Sub ReportGridView_RowCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewCommandEventArgs) Handles ReportGridView.RowCommand
         'this routine runs when a lnklink control is clicked
         'from either type of viewport
-        Dim strLOCfilename As String
+        Dim fileName As String
         ' The grid also raises this event for sort and page commands, whose argument is not a row
         ' index, so only these two names are handled. The match is case-sensitive.
         If e.CommandName.CompareTo("pdfLink") = 0 Then
             ' CommandArgument is the row index on the current page, and that row's first data key
             ' must convert to Int32.
-            Dim tmppdfnum As Integer = Convert.ToInt32(Me.ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim tmppdf As New Webreports
-            tmppdf.SetFilename(tmppdfnum)
-            strLOCfilename = tmppdf.PdfFileName
+            Dim measureKey As Integer = Convert.ToInt32(Me.ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            Dim report As New Webreports
+            report.SetFilename(measureKey)
+            fileName = report.PdfFileName
             ' The settings are joined with no separator, so each must carry its own slashes.
             ' Redirect ends the response, so the html check below never runs after it.
-            Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & WebConfigurationManager.AppSettings("BillsLink") & strLOCfilename)
+            Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & WebConfigurationManager.AppSettings("BillsLink") & fileName)
         End If 'PdfLink
 
         If e.CommandName.CompareTo("htmlLink") = 0 Then
-            Dim tmphtmlnum As Integer = Convert.ToInt32(Me.ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim tmphtml As New Webreports
-            tmphtml.SetFilename(tmphtmlnum)
-            strLOCfilename = tmphtml.HtmlFileName
-            Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & WebConfigurationManager.AppSettings("BillsLink") & strLOCfilename)
+            Dim measureKey As Integer = Convert.ToInt32(Me.ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            Dim report As New Webreports
+            report.SetFilename(measureKey)
+            fileName = report.HtmlFileName
+            Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & WebConfigurationManager.AppSettings("BillsLink") & fileName)
         End If 'HtmlLink
 
     End Sub

@@ -27,7 +27,7 @@ Partial Public Class measurespassed
     ''' untouched.
     ''' </summary>
     Protected Sub ReportGridView_RowCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewCommandEventArgs) Handles ReportGridView.RowCommand
-        Dim hyperlinkText As String
+        Dim fileName As String
  
         ' If the user clicked on a column with a CommandButton...  
      
@@ -38,12 +38,12 @@ Partial Public Class measurespassed
             Dim measureid As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             Dim wr As New Webreports
             wr.SetFilename(measureid)
-            hyperlinkText = wr.PdfFileName
+            fileName = wr.PdfFileName
             ' The three settings and the file name are joined with no separator, so the settings
             ' must supply their own slashes. Redirect ends the request, so the htmlLink check
             ' below never runs after it.
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & _
-                                              WebConfigurationManager.AppSettings("BillsLink") & hyperlinkText)
+                                              WebConfigurationManager.AppSettings("BillsLink") & fileName)
         End If
 
         If e.CommandName.CompareTo("htmlLink") = 0 Then
@@ -51,9 +51,9 @@ Partial Public Class measurespassed
             Dim measureid As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             Dim wr As New Webreports
             wr.SetFilename(measureid)
-            hyperlinkText = wr.HtmlFileName
+            fileName = wr.HtmlFileName
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & _
-                                              WebConfigurationManager.AppSettings("BillsLink") & hyperlinkText)
+                                              WebConfigurationManager.AppSettings("BillsLink") & fileName)
         End If
 
 

@@ -6,9 +6,9 @@ Partial Class RptActsWoSignature
     Inherits System.Web.UI.Page
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim DateTime As New Webreports
+        Dim report As New Webreports
         ' This is refreshed on every request, including postbacks from the style selector.
-        lblDateTime.Text = DateTime.DateTime()
+        lblDateTime.Text = report.DateTime()
 
         SessionTitle.Text = System.Web.Configuration.WebConfigurationManager.AppSettings.Item("SessionTitle")
         ReportTitle.Text = "Measures That Became Acts Without The Governor's Signature"
@@ -20,9 +20,9 @@ Partial Class RptActsWoSignature
             ' CommandArgument carries the row index, which selects that row's data key. A value
             ' that does not convert to Int32 throws.
             Dim intKey As Integer = Convert.ToInt32(Me.ReportGridview.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim filename As New Webreports
-            filename.SetFilename(intKey)
-            Dim fname As String = filename.PdfFileName
+            Dim report As New Webreports
+            report.SetFilename(intKey)
+            Dim fname As String = report.PdfFileName
             ' The URL is the three app settings joined in this order, followed by the file name,
             ' and a missing setting adds nothing. Redirect ends the response, so the htmlLink
             ' check below is not reached.
@@ -30,9 +30,9 @@ Partial Class RptActsWoSignature
         End If
         If e.CommandName.CompareTo("htmlLink") = 0 Then
             Dim intKey As Integer = Convert.ToInt32(Me.ReportGridview.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim filename As New Webreports
-            filename.SetFilename(intKey)
-            Dim fname As String = filename.HtmlFileName
+            Dim report As New Webreports
+            report.SetFilename(intKey)
+            Dim fname As String = report.HtmlFileName
             Response.Redirect(System.Web.Configuration.WebConfigurationManager.AppSettings.Item("WebsiteLink") & System.Web.Configuration.WebConfigurationManager.AppSettings.Item("SessionLink") & System.Web.Configuration.WebConfigurationManager.AppSettings.Item("BillsLink") & fname)
         End If
 

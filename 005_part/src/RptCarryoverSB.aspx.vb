@@ -29,7 +29,7 @@ Partial Public Class RptCarryoverSB
     ''' untouched.
     ''' </summary>
     Protected Sub ReportGridView_RowCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewCommandEventArgs) Handles ReportGridView.RowCommand
-        Dim hyperlinkText As String
+        Dim fileName As String
  
         ' If the user clicked on a column with a CommandButton...  
     
@@ -41,13 +41,13 @@ Partial Public Class RptCarryoverSB
             Dim measureid As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             Dim wr As New Webreports
             wr.SetFilename(measureid)
-            hyperlinkText = wr.PdfFileName
+            fileName = wr.PdfFileName
            
             ' The three settings and the file name are joined with no separator, so the settings
             ' must supply their own slashes. Redirect ends the request, so the htmlLink check
             ' below never runs after it.
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & _
-                                                    WebConfigurationManager.AppSettings("BillsLink") & hyperlinkText)
+                                                    WebConfigurationManager.AppSettings("BillsLink") & fileName)
         End If
 
         If e.CommandName.CompareTo("htmlLink") = 0 Then
@@ -55,10 +55,10 @@ Partial Public Class RptCarryoverSB
             Dim measureid As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             Dim wr As New Webreports
             wr.SetFilename(measureid)
-            hyperlinkText = wr.HtmlFileName
+            fileName = wr.HtmlFileName
            
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & _
-                                                    WebConfigurationManager.AppSettings("BillsLink") & hyperlinkText)
+                                                    WebConfigurationManager.AppSettings("BillsLink") & fileName)
         End If
 
 

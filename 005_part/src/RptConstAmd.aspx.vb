@@ -2,7 +2,6 @@ Imports System.Web
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports System.Web.Configuration
-Imports ValidMeasure.Sub_Functions
 
 
 Partial Class More_Reports_conam_rpt
@@ -19,8 +18,8 @@ Partial Class More_Reports_conam_rpt
     ''' Filled in the label's own Load event, so the time is set again on every request.
     ''' </summary>
     Protected Sub lblDateTime_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblDateTime.Load
-        Dim myDateTime As New WebReports
-        lblDateTime.Text = myDateTime.DateTime
+        Dim report As New Webreports
+        lblDateTime.Text = report.DateTime
     End Sub
 
     Protected Sub ButtonHome_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonHome.Click
@@ -33,15 +32,15 @@ Partial Class More_Reports_conam_rpt
         If e.CommandName.CompareTo("pdfLink") = 0 Then
 
             Dim pdffilename As String
-            Dim tempid As Integer
-            Dim clickedFileName As WebReports
+            Dim measureKey As Integer
+            Dim report As Webreports
             ' Get measure id
-            tempid = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            measureKey = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             ' The CommandArgument is a row index on the current grid page. DataKeys maps it to the
             ' measure id.
-            clickedFileName = New WebReports
-            clickedFileName.SetFilename(tempid)
-            pdffilename = clickedFileName.PdfFileName
+            report = New Webreports
+            report.SetFilename(measureKey)
+            pdffilename = report.PdfFileName
 
             ' Redirect ends the response, so the htmlLink check below is skipped after a PDF
             ' click.
@@ -50,13 +49,13 @@ Partial Class More_Reports_conam_rpt
 
         If e.CommandName.CompareTo("htmlLink") = 0 Then
             Dim htmlfilename As String
-            Dim tempid As Integer
-            Dim clickedFileName As WebReports
+            Dim measureKey As Integer
+            Dim report As Webreports
             ' Get measure id
-            tempid = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            clickedFileName = New WebReports
-            clickedFileName.SetFilename(tempid)
-            htmlfilename = clickedFileName.HtmlFileName
+            measureKey = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            report = New Webreports
+            report.SetFilename(measureKey)
+            htmlfilename = report.HtmlFileName
 
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") + WebConfigurationManager.AppSettings("SessionLink") + WebConfigurationManager.AppSettings("BillsLink") + htmlfilename)
         End If

@@ -38,11 +38,11 @@ Partial Class RptDailyDocs
             report.SetFilenameDD(DailyDocReportNum)
 
             Dim Filename As String = report.CommrptPdfFileName
-            Dim CommrptPdfFileName As String = "HFA"
-            Dim sCRpdf As String = "SFA"
+            Dim hfaType As String = "HFA"
+            Dim sfaType As String = "SFA"
             ' File names containing HFA or SFA are served from the bills path. Every other
             ' committee report file is served from the committee report path.
-            If Filename.Contains(CommrptPdfFileName) Or Filename.Contains(sCRpdf) Then
+            If Filename.Contains(hfaType) Or Filename.Contains(sfaType) Then
                 ' Response.Redirect ends the response here, so none of the later command checks
                 ' run.
                 Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & _
@@ -70,11 +70,11 @@ Partial Class RptDailyDocs
 
             Dim CommrptHtmlFilename As String = report.CommrptHtmlFileName
 
-            Dim CommrptPdfFileName As String = "HFA"
-            Dim sCRpdf As String = "SFA"
+            Dim hfaType As String = "HFA"
+            Dim sfaType As String = "SFA"
             ' The HTML branch uses the same HFA/SFA routing as the PDF branch, so both formats of
             ' one report resolve to the same folder.
-            If CommrptHtmlFilename.Contains(CommrptPdfFileName) Or CommrptHtmlFilename.Contains(sCRpdf) Then
+            If CommrptHtmlFilename.Contains(hfaType) Or CommrptHtmlFilename.Contains(sfaType) Then
                 Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & _
                 WebConfigurationManager.AppSettings("SessionLink") & _
                 WebConfigurationManager.AppSettings("BillsLink") & _

@@ -2,7 +2,6 @@ Imports System.Web
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports System.Web.Configuration
-Imports ValidMeasure.Sub_Functions
 
 
 Partial Class RptDisagreeS
@@ -17,9 +16,9 @@ Partial Class RptDisagreeS
         If Not Page.IsPostBack Then
             ReportGridView.Sort("type,number", SortDirection.Ascending)
         End If
-        Dim myDateTime As New WebReports
+        Dim report As New Webreports
         ' This runs on postbacks too, so the time shown is refreshed on every request.
-        lblDateTime.Text = myDateTime.DateTime
+        lblDateTime.Text = report.DateTime
 
         SessionTitle.Text = WebConfigurationManager.AppSettings("SessionTitle")
         ReportTitle.Text = "Senate Measures with a House Draft Disagreed to by the Senate"
@@ -31,15 +30,15 @@ Partial Class RptDisagreeS
         If e.CommandName.CompareTo("pdfLink") = 0 Then
 
             Dim pdffilename As String
-            Dim tempid As Integer
-            Dim clickedFileName As WebReports
+            Dim measureKey As Integer
+            Dim report As Webreports
             ' Get measure id
-            tempid = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            measureKey = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             ' The CommandArgument is read as a row index into DataKeys. A non-numeric value makes
             ' Convert.ToInt32 throw.
-            clickedFileName = New WebReports
-            clickedFileName.SetFilename(tempid)
-            pdffilename = clickedFileName.PdfFileName
+            report = New Webreports
+            report.SetFilename(measureKey)
+            pdffilename = report.PdfFileName
 
             ' The URL is plain concatenation, so the settings must carry their own separators.
             ' Redirect ends the response, so the check below never runs for a PDF click.
@@ -48,13 +47,13 @@ Partial Class RptDisagreeS
 
         If e.CommandName.CompareTo("htmlLink") = 0 Then
             Dim htmlfilename As String
-            Dim tempid As Integer
-            Dim clickedFileName As WebReports
+            Dim measureKey As Integer
+            Dim report As Webreports
             ' Get measure id
-            tempid = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            clickedFileName = New WebReports
-            clickedFileName.SetFilename(tempid)
-            htmlfilename = clickedFileName.HtmlFileName
+            measureKey = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            report = New Webreports
+            report.SetFilename(measureKey)
+            htmlfilename = report.HtmlFileName
 
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") + WebConfigurationManager.AppSettings("SessionLink") + WebConfigurationManager.AppSettings("BillsLink") + htmlfilename)
         End If

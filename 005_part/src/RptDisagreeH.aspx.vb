@@ -1,5 +1,3 @@
-Imports ValidMeasure.VALDENEX.Model
-Imports ValidMeasure.VALDENEX.DB
 Imports System.Web.Configuration
 
 Partial Class RptDisagreeH
@@ -14,8 +12,8 @@ Partial Class RptDisagreeH
         End If
 
         ' Get the real date time.
-        Dim updatetime As New Webreports()
-        Me.lblDateTime.Text = updatetime.DateTime()
+        Dim report As New Webreports()
+        Me.lblDateTime.Text = report.DateTime()
 
         ' Site wide variable to display the name of the current session.
         Me.SessionTitle.Text = WebConfigurationManager.AppSettings.Item("SessionTitle")
@@ -49,7 +47,7 @@ Partial Class RptDisagreeH
 
             ' Redirect ends the response, so execution stops here. The settings are concatenated
             ' without separators and must supply their own slashes.
-            Response.Redirect((WebConfigurationManager.AppSettings.Item("WebsiteLink") + (WebConfigurationManager.AppSettings.Item("SessionLink") + (WebConfigurationManager.AppSettings.Item("BillsLink") + FileName))))
+            Response.Redirect(WebConfigurationManager.AppSettings.Item("WebsiteLink") + WebConfigurationManager.AppSettings.Item("SessionLink") + WebConfigurationManager.AppSettings.Item("BillsLink") + FileName)
 
         End If
 
@@ -71,7 +69,7 @@ Partial Class RptDisagreeH
             wr.SetFilename(key)
             sFileName = wr.HtmlFileName
 
-            Response.Redirect((WebConfigurationManager.AppSettings.Item("WebsiteLink") + (WebConfigurationManager.AppSettings.Item("SessionLink") + (WebConfigurationManager.AppSettings.Item("BillsLink") + sFileName))))
+            Response.Redirect(WebConfigurationManager.AppSettings.Item("WebsiteLink") + WebConfigurationManager.AppSettings.Item("SessionLink") + WebConfigurationManager.AppSettings.Item("BillsLink") + sFileName)
 
         End If
 

@@ -27,7 +27,6 @@ Partial Class RptInterimNotices
     Function GetPDFname(ByVal filename As String) As String
         Dim pdfname As String
 
-        pdfname = Nothing
         pdfname = UCase(filename).Replace(".HTM", ".PDF")
         Return pdfname
 

@@ -30,28 +30,28 @@ Public Partial Class RptIntroHB
             ' Convert the row index stored in the CommandArgument
             ' property to an Integer.
             Dim index As Integer = Convert.ToInt32(e.CommandArgument)
-            Dim rptno As Integer
+            Dim measureKey As Integer
             ' CommandArgument is a row index into the rows now shown, and DataKeys must hold the
-            ' report number for that row.
-            rptno = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
-            Dim myRptPdf As New Webreports
+            ' measure key for that row.
+            measureKey = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
+            Dim report As New Webreports
             Dim myRptFile As String
-            myRptPdf.SetFilename(rptno)
-            myRptFile = myRptPdf.PdfFileName
+            report.SetFilename(measureKey)
+            myRptFile = report.PdfFileName
             ' The URL is the three configured path settings followed by the file name Webreports
-            ' derives from the number.
+            ' derives from the key.
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") + WebConfigurationManager.AppSettings("SessionLink") + WebConfigurationManager.AppSettings("BillsLink") + myRptFile)
         End If
         If (e.CommandName.CompareTo("htmlLink") = 0) Then
             ' Convert the row index stored in the CommandArgument
             ' property to an Integer.
             Dim index As Integer = Convert.ToInt32(e.CommandArgument)
-            Dim rptno As Integer
-            rptno = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
-            Dim myRptHtml As New Webreports
+            Dim measureKey As Integer
+            measureKey = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
+            Dim report As New Webreports
             Dim myRptFile As String
-            myRptHtml.SetFilename(rptno)
-            myRptFile = myRptHtml.HtmlFileName
+            report.SetFilename(measureKey)
+            myRptFile = report.HtmlFileName
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") + WebConfigurationManager.AppSettings("SessionLink") + WebConfigurationManager.AppSettings("BillsLink") + myRptFile)
         End If
     End Sub

@@ -1,5 +1,3 @@
-Imports ValidMeasure.VALDENEX.Model
-Imports ValidMeasure.VALDENEX.DB
 Imports System.Web.Configuration
 
 Partial Class RptPassedSecondX
@@ -16,8 +14,8 @@ Partial Class RptPassedSecondX
         End If
 
         ' Get the real date time.
-        Dim updatetime As New Webreports()
-        lblDateTime.Text = updatetime.DateTime()
+        Dim report As New Webreports()
+        lblDateTime.Text = report.DateTime()
 
         ' Site wide variable to display the name of the current session.
         Me.SessionTitle.Text = WebConfigurationManager.AppSettings.Item("SessionTitle")
@@ -53,7 +51,7 @@ Partial Class RptPassedSecondX
             ' The three settings are joined as they stand, so each must carry its own slashes, and
             ' a missing key adds nothing. Redirect ends the response here, so the htmlLink check
             ' below never runs for this request.
-            Response.Redirect((WebConfigurationManager.AppSettings.Item("WebsiteLink") + (WebConfigurationManager.AppSettings.Item("SessionLink") + (WebConfigurationManager.AppSettings.Item("BillsLink") + FileName))))
+            Response.Redirect(WebConfigurationManager.AppSettings.Item("WebsiteLink") + WebConfigurationManager.AppSettings.Item("SessionLink") + WebConfigurationManager.AppSettings.Item("BillsLink") + FileName)
 
         End If
 
@@ -75,7 +73,7 @@ Partial Class RptPassedSecondX
             wr.SetFilename(key)
             sFileName = wr.HtmlFileName
 
-            Response.Redirect((WebConfigurationManager.AppSettings.Item("WebsiteLink") + (WebConfigurationManager.AppSettings.Item("SessionLink") + (WebConfigurationManager.AppSettings.Item("BillsLink") + sFileName))))
+            Response.Redirect(WebConfigurationManager.AppSettings.Item("WebsiteLink") + WebConfigurationManager.AppSettings.Item("SessionLink") + WebConfigurationManager.AppSettings.Item("BillsLink") + sFileName)
 
         End If
     End Sub

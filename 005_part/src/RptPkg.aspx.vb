@@ -38,9 +38,9 @@ Partial Class RptPkg
             ' CommandArgument is the row index on the current grid page, matching how DataKeys is
             ' indexed.
             Dim index As Integer = Convert.ToInt32(e.CommandArgument)
-            Dim vm As Integer = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
             Dim wr As New Webreports
-            wr.SetFilename(vm)
+            wr.SetFilename(measureKey)
             Dim filename = wr.PdfFileName
             ' Redirect ends the response, so the html branch is not reached after this one.
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & WebConfigurationManager.AppSettings("BillsLink") & filename)
@@ -49,9 +49,9 @@ Partial Class RptPkg
         'HTML link in grid
         If e.CommandName.CompareTo("htmlLink") = 0 Then
             Dim index As Integer = Convert.ToInt32(e.CommandArgument)
-            Dim vm As Integer = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
             Dim wr As New Webreports
-            wr.SetFilename(vm)
+            wr.SetFilename(measureKey)
             Dim filename = wr.HtmlFileName
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & WebConfigurationManager.AppSettings("BillsLink") & filename)
         End If

@@ -13,9 +13,9 @@ Partial Class RptResosAdopted
             Me.ReportGridView.Sort("type,number", SortDirection.Ascending)
         End If
 
-        Dim DateTime As New Webreports
+        Dim report As New Webreports
         ' This is set on every request, so the time shown is that of the latest postback.
-        lblDateTime.Text = DateTime.DateTime()
+        lblDateTime.Text = report.DateTime()
 
         SessionTitle.Text = System.Web.Configuration.WebConfigurationManager.AppSettings.Item("SessionTitle")
         ReportTitle.Text = "Resolutions Adopted"
@@ -27,17 +27,17 @@ Partial Class RptResosAdopted
             ' CommandArgument carries the row index, which selects that row's data key. Both must
             ' convert to Int32.
             Dim intKey As Integer = Convert.ToInt32(Me.ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim filename As New Webreports
-            filename.SetFilename(intKey)
-            Dim fname As String = filename.PdfFileName
+            Dim report As New Webreports
+            report.SetFilename(intKey)
+            Dim fname As String = report.PdfFileName
             ' Redirect ends the response, so the htmlLink check below is not reached after this.
             Response.Redirect(System.Web.Configuration.WebConfigurationManager.AppSettings.Item("WebsiteLink") & System.Web.Configuration.WebConfigurationManager.AppSettings.Item("SessionLink") & System.Web.Configuration.WebConfigurationManager.AppSettings.Item("BillsLink") & fname)
         End If
         If e.CommandName.CompareTo("htmlLink") = 0 Then
             Dim intKey As Integer = Convert.ToInt32(Me.ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
-            Dim filename As New Webreports
-            filename.SetFilename(intKey)
-            Dim fname As String = filename.HtmlFileName
+            Dim report As New Webreports
+            report.SetFilename(intKey)
+            Dim fname As String = report.HtmlFileName
             Response.Redirect(System.Web.Configuration.WebConfigurationManager.AppSettings.Item("WebsiteLink") & System.Web.Configuration.WebConfigurationManager.AppSettings.Item("SessionLink") & System.Web.Configuration.WebConfigurationManager.AppSettings.Item("BillsLink") & fname)
         End If
 

@@ -1,6 +1,5 @@
 Imports System.Data.SqlClient
 Imports System.Web.UI.DataBinder
-Imports Resources.Resource
 Imports System.Web.Configuration
 
 Partial Class RptStandingCommitteeH
@@ -25,18 +24,18 @@ Partial Class RptStandingCommitteeH
             ' own sort state.
             ReportGridView.Sort("rpt_no", SortDirection.Ascending)
         End If
-        Dim webreports As New Webreports
-        lblDateTime.Text = webreports.DateTime()
+        Dim report As New Webreports
+        lblDateTime.Text = report.DateTime()
         SessionTitle.Text = WebConfigurationManager.AppSettings("SessionTitle")
         ReportTitle.Text = "House Committee Reports"
     End Sub
     Protected Sub ReportGridView_RowCommand(ByVal sender As Object, ByVal e As GridViewCommandEventArgs) Handles ReportGridView.RowCommand
         If e.CommandName.CompareTo("pdfLink") = 0 Then
             ' CommandArgument holds the row index. DataKeys turns it into the row's key, which
-            ' must convert to an Integer report number.
-            Dim rptInt As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            ' must convert to an Integer.
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             Dim wr As New Webreports
-            wr.SetFilename(rptInt)
+            wr.SetFilename(measureKey)
             Dim fileName As String = wr.PdfFileName
             ' The URL is three app settings and the file name joined with nothing between them, so
             ' the settings must supply their own slashes. Response.Redirect ends the request, so
@@ -45,9 +44,9 @@ Partial Class RptStandingCommitteeH
         End If
 
         If e.CommandName.CompareTo("htmlLink") = 0 Then
-            Dim rptInt As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             Dim wr As New Webreports
-            wr.SetFilename(rptInt)
+            wr.SetFilename(measureKey)
             Dim fileName As String = wr.HtmlFileName
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & WebConfigurationManager.AppSettings("BillsLink") & fileName)
         End If

@@ -25,14 +25,14 @@ Partial Public Class RptStandingCommitteeS
 
     Protected Sub ReportGridView_RowCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewCommandEventArgs) Handles ReportGridView.RowCommand
         If e.CommandName.CompareTo("pdfLink") = 0 Then
-            Dim indexFilename As Integer
+            Dim measureKey As Integer
             Dim Filename As String
 
-            ' CommandArgument is the row index, and that row's data key is the report index.
-            indexFilename = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            ' CommandArgument is the row index, and that row's data key is the measure key.
+            measureKey = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
 
             Dim Report As New Webreports
-            Report.SetFilename(indexFilename)
+            Report.SetFilename(measureKey)
             Filename = Report.PdfFileName
 
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") + WebConfigurationManager.AppSettings("SessionLink") + WebConfigurationManager.AppSettings("BillsLink") + Filename)
@@ -41,13 +41,13 @@ Partial Public Class RptStandingCommitteeS
         ' This is the same lookup as above but opens the HTML file. Response.Redirect ends the
         ' request, so at most one branch runs.
         If e.CommandName.CompareTo("htmlLink") = 0 Then
-            Dim indexFilename As Integer
+            Dim measureKey As Integer
             Dim Filename As String
 
-            indexFilename = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+            measureKey = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
 
             Dim Report As New Webreports
-            Report.SetFilename(indexFilename)
+            Report.SetFilename(measureKey)
             Filename = Report.HtmlFileName
 
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") + WebConfigurationManager.AppSettings("SessionLink") + WebConfigurationManager.AppSettings("BillsLink") + Filename)

@@ -1,4 +1,3 @@
-Imports Resources.Resource
 Imports System.Web.Configuration
 
 Partial Class SCRreport
@@ -34,9 +33,9 @@ Partial Class SCRreport
          If e.CommandName.CompareTo("pdfLink") = 0 Then
              ' CommandArgument holds the row index. DataKeys turns it into the row's key, which
              ' must convert to an Integer.
-             Dim rptInt As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+             Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
              Dim wr As New Webreports
-             wr.SetFilename(rptInt)
+             wr.SetFilename(measureKey)
              Dim fileName As String = wr.PdfFileName
             ' The URL is three app settings and the file name joined with nothing between them.
             ' Response.Redirect ends the request, so the htmlLink branch is not reached.
@@ -44,9 +43,9 @@ Partial Class SCRreport
         End If
 
          If e.CommandName.CompareTo("htmlLink") = 0 Then
-             Dim rptInt As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
+             Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
              Dim wr As New Webreports
-             wr.SetFilename(rptInt)
+             wr.SetFilename(measureKey)
              Dim fileName As String = wr.HtmlFileName
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") & WebConfigurationManager.AppSettings("SessionLink") & WebConfigurationManager.AppSettings("BillsLink") & fileName)
         End If

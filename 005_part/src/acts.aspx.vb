@@ -31,7 +31,6 @@ Partial Class acts
 
         If e.CommandName.CompareTo("pdfLink") = 0 Then
             Dim pdfname As String
-            pdfname = Nothing
 
             ' CommandArgument must be the row index within the current page, because it indexes
             ' DataKeys. A key that is not numeric makes Convert throw.
@@ -47,7 +46,6 @@ Partial Class acts
 
         If e.CommandName.CompareTo("htmlLink") = 0 Then
             Dim filename As String
-            filename = Nothing
 
             Dim filenumber As Integer = Convert.ToInt32(ReportGridview.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             Dim wr As New Webreports

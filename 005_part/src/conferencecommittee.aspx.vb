@@ -28,14 +28,14 @@ Public Partial Class conferencecommittee
             ' Convert the row index stored in the CommandArgument
             ' property to an Integer.
             Dim index As Integer = Convert.ToInt32(e.CommandArgument)
-            Dim rptno As Integer
-            ' DataKeys holds the raw rpt_no, so the redirect uses the stored number even where the
-            ' shown link text was rewritten.
-            rptno = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
-            Dim myRptPdf As New Webreports
+            Dim measureKey As Integer
+            ' DataKeys holds the measure's p_key, so the redirect does not depend on the link text
+            ' that RowDataBound may rewrite.
+            measureKey = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
+            Dim report As New Webreports
             Dim myRptFile As String
-            myRptPdf.SetFilename(rptno)
-            myRptFile = myRptPdf.PdfFileName
+            report.SetFilename(measureKey)
+            myRptFile = report.PdfFileName
             ' PDF and HTML files both resolve under the BillsLink path; only the file name from
             ' Webreports differs.
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") + WebConfigurationManager.AppSettings("SessionLink") + WebConfigurationManager.AppSettings("BillsLink") + myRptFile)
@@ -44,12 +44,12 @@ Public Partial Class conferencecommittee
             ' Convert the row index stored in the CommandArgument
             ' property to an Integer.
             Dim index As Integer = Convert.ToInt32(e.CommandArgument)
-            Dim rptno As Integer
-            rptno = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
-            Dim myRptHtml As New Webreports
+            Dim measureKey As Integer
+            measureKey = Convert.ToInt32(ReportGridView.DataKeys(index).Value)
+            Dim report As New Webreports
             Dim myRptFile As String
-            myRptHtml.SetFilename(rptno)
-            myRptFile = myRptHtml.HtmlFileName
+            report.SetFilename(measureKey)
+            myRptFile = report.HtmlFileName
             Response.Redirect(WebConfigurationManager.AppSettings("WebsiteLink") + WebConfigurationManager.AppSettings("SessionLink") + WebConfigurationManager.AppSettings("BillsLink") + myRptFile)
         End If
     End Sub
@@ -66,12 +66,12 @@ Public Partial Class conferencecommittee
             ' Reports numbered above 20000 are shown as the number minus 20000 with "-10"
             ' appended. For example, 20015 is shown as "15-10". Numbers of 20000 or less keep the
             ' text from the markup.
-            Dim row As Integer = Convert.ToInt32(DataBinder.Eval(e.Row.DataItem, "rpt_no"))
-            If row > 20000 Then
-                Dim number As HyperLink = CType(e.Row.FindControl("HyperLinkRptno"), HyperLink)
-                ' Only the link text changes. The data key and the sort still use the raw rpt_no,
+            Dim rptNo As Integer = Convert.ToInt32(DataBinder.Eval(e.Row.DataItem, "rpt_no"))
+            If rptNo > 20000 Then
+                Dim hyperLinkRptno As HyperLink = CType(e.Row.FindControl("HyperLinkRptno"), HyperLink)
+                ' Only the link text changes. The sort still uses the raw rpt_no,
                 ' so these rows sort after all lower numbers.
-                number.Text = CStr(row - 20000) + "-10"
+                hyperLinkRptno.Text = CStr(rptNo - 20000) + "-10"
             End If
         End If
     End Sub

@@ -33,7 +33,6 @@ Partial Class veto
 
         If e.CommandName.CompareTo("pdfLink") = 0 Then
             Dim pdfname As String
-            pdfname = Nothing
             ' CommandArgument must be the row's index within the current page, since it indexes
             ' DataKeys. A key that is not numeric makes Convert throw.
             Dim filenumber As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
@@ -48,7 +47,6 @@ Partial Class veto
 
         If e.CommandName.CompareTo("htmlLink") = 0 Then
             Dim filename As String
-            filename = Nothing
             Dim filenumber As Integer = Convert.ToInt32(ReportGridView.DataKeys(Convert.ToInt32(e.CommandArgument)).Value)
             Dim wr As New Webreports
             wr.SetFilename(filenumber)

@@ -35,10 +35,10 @@ Partial Class vetooverride
             ' CommandArgument holds the row index within the current page, which is also the index
             ' into DataKeys. A value past the page's rows throws here.
             Dim lineNumber As Integer = Convert.ToInt32(e.CommandArgument)
-            Dim billsNumber As Integer = Convert.ToInt32(ReportGridView.DataKeys(lineNumber).Value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(lineNumber).Value)
 
             billsDetail = New Webreports()
-            billsDetail.SetFilename(billsNumber)
+            billsDetail.SetFilename(measureKey)
             ' Build complete filepath for pdf and redirect
             billsFilename = billsDetail.PdfFileName
             ' The three settings are joined with no separator, so each must carry its own slashes.
@@ -54,10 +54,10 @@ Partial Class vetooverride
             Dim billsFilename As String
             Dim billsDetail As Webreports
             Dim lineNumber As Integer = Convert.ToInt32(e.CommandArgument)
-            Dim billsNumber As Integer = Convert.ToInt32(ReportGridView.DataKeys(lineNumber).Value)
+            Dim measureKey As Integer = Convert.ToInt32(ReportGridView.DataKeys(lineNumber).Value)
 
             billsDetail = New Webreports()
-            billsDetail.SetFilename(billsNumber)
+            billsDetail.SetFilename(measureKey)
             ' Build complete filepath for html and redirect
             billsFilename = billsDetail.HtmlFileName
             ' Same URL build as the PDF branch; only the filename property differs.
