@@ -11,15 +11,6 @@ Public Class GridViewExportUtil
         HttpContext.Current.Response.AddHeader("content-disposition", String.Format("attachment; filename={0}", filename))
         HttpContext.Current.Response.ContentType = "text/csv"
 
-        Dim i As Integer
-        Dim stringWrite As New System.IO.StringWriter()
-
-        Dim myTable As New System.Web.UI.WebControls.Table()
-        myTable.GridLines = gv.GridLines
-
-        '* to begin, set the column to 0.
-        i = 0 ' to start with 0th column
-
         If Not gv.HeaderRow Is Nothing Then
             ' Sortable GridView headers hold LinkButtons. Turning them into labels lets BreakItUp
             ' read their text.
@@ -94,15 +85,11 @@ Public Class GridViewExportUtil
         HttpContext.Current.Response.AddHeader("content-disposition", String.Format("attachment; filename={0}", fileName))
         HttpContext.Current.Response.ContentType = "application/ms-excel"
 
-        Dim i As Integer
         Dim stringWrite As New System.IO.StringWriter()
         Dim htmlWrite As New System.Web.UI.HtmlTextWriter(stringWrite)
 
         Dim myTable As New System.Web.UI.WebControls.Table()
         myTable.GridLines = gv.GridLines
-
-        '* to begin, set the column to 0.
-        i = 0 ' to start with 0th column
 
         If Not gv.HeaderRow Is Nothing Then
             PrepareControlForExport(gv.HeaderRow)
@@ -175,12 +162,10 @@ Public Class GridViewExportUtil
         Next
 
         If Not gv.FooterRow Is Nothing Then
-            Dim theExcelLine As New TableRow
             PrepareControlForExport(gv.FooterRow)
             ' The footer row goes into the table as a whole, without being split into items or
             ' having codes joined.
             myTable.Rows.Add(gv.FooterRow)
-            theExcelLine.Dispose()
         End If
 
         ' The table is written as HTML. With the ms-excel content type, Excel opens it as a
@@ -223,12 +208,12 @@ Public Class GridViewExportUtil
             If TypeOf current Is LinkButton Then
                 control.Controls.Remove(current)
 
-                Dim labe As New Label
-                labe.Text = CType(current, LinkButton).Text
+                Dim buttonLabel As New Label
+                buttonLabel.Text = CType(current, LinkButton).Text
 
                 ' The label goes in at the link's old index so the column order stays the same.
-                control.Controls.AddAt(i, labe)
-                labe.Dispose()
+                control.Controls.AddAt(i, buttonLabel)
+                buttonLabel.Dispose()
             ElseIf TypeOf current Is ImageButton Then
                 control.Controls.Remove(current)
             ElseIf TypeOf current Is HyperLink Then

@@ -161,7 +161,7 @@ Public Class Webreports
         Dim timestring As Date
 
         ' DateValue drops the time part. The month abbreviation follows the current culture.
-        datestring = CDate(DateValue(Now)).ToString("MMM dd, yyyy")
+        datestring = DateValue(Now).ToString("MMM dd, yyyy")
         ' TimeOfDay carries the minimum date, so concatenating it shows only the time, in the
         ' current culture's long time format.
         timestring = TimeOfDay
@@ -173,22 +173,22 @@ Public Class Webreports
     ' Purpose:     Returns dataset with bill information from the WebInfo class
     ' **
     Public Function GetBillInfo(ByVal BillType As String, ByVal BillNumber As Integer) As DataSet
-        Dim gdisp As WebInfo
-        gdisp = New WebInfo
-        gdisp.BillType = BillType
-        gdisp.Number = BillNumber
-        GetBillInfo = gdisp.GetInfo
+        Dim info As WebInfo
+        info = New WebInfo
+        info.BillType = BillType
+        info.Number = BillNumber
+        GetBillInfo = info.GetInfo
     End Function
 
     Public Function GetBillStatus(ByVal BillType As String, ByVal BillNumber As Integer) As DataSet
-        Dim gdisp As WebInfo
-        gdisp = New WebInfo
-        gdisp.BillType = BillType
-        gdisp.Number = BillNumber
+        Dim info As WebInfo
+        info = New WebInfo
+        info.BillType = BillType
+        info.Number = BillNumber
         Try
             ' Any failure in GetStatus comes back as Nothing, so callers must check for it.
             ' GetBillInfo lets the same kind of failure propagate.
-            GetBillStatus = gdisp.GetStatus
+            GetBillStatus = info.GetStatus
         Catch ex As Exception
             GetBillStatus = Nothing
         End Try
@@ -196,20 +196,20 @@ Public Class Webreports
 
     Public Function getIntroducer(ByVal BillType As String, ByVal BillNumber As Integer) As DataSet
         Dim comm As SqlCommand
-        Dim gdisp As WebInfo
-        gdisp = New WebInfo
-        gdisp.BillType = BillType
-        gdisp.Number = BillNumber
+        Dim info As WebInfo
+        info = New WebInfo
+        info.BillType = BillType
+        info.Number = BillNumber
 
         ' Returns Nothing for a bill that does not exist. Otherwise the DataSet has one table,
         ' "Introstring", with a single column, introString.
-        If Not (gdisp.Exists) Then
+        If Not (info.Exists) Then
             Return Nothing
         End If
 
         Dim commandString As String = "SELECT dbo.introstring(@pkey) as introString"
         comm = New SqlCommand(commandString)
-        comm.Parameters.AddWithValue("@pkey", gdisp.MeasureID)
+        comm.Parameters.AddWithValue("@pkey", info.MeasureID)
 
         getIntroducer = WebShared.WebShared.FillDataSet(comm, "Introstring")
 
@@ -438,7 +438,7 @@ Public Class Webreports
         End Select
         ' There is no ORDER BY here, so the order of rows is not defined, unlike in the other
         ' lists.
-        Dim commandstring As [String] = "SELECT * FROM " & view & " WHERE type IN ('" & billtype & "')"
+        Dim commandstring As String = "SELECT * FROM " & view & " WHERE type IN ('" & billtype & "')"
         Dim comm As New SqlCommand(commandstring)
         BillsIntroduced = WebShared.WebShared.FillDataSet(comm, "Billintro")
     End Function
