@@ -37,7 +37,7 @@ start_stack() {
   echo $! > "$RUN/sqlserver.pid"
   # ASP.NET host (with the vbnc shim on its PATH) and nginx in front of it
   PATH="$ROOT/stubs:$PATH" nohup fastcgi-mono-server4 --socket=tcp:127.0.0.1:9330 \
-    --applications="/WebReportsApp:$ROOT/WebReportsApp,/App:$ROOT/005_part/src,/ArchiveRedirect:$ROOT/ArchiveRedirect" \
+    --applications="/WebReportsApp:$ROOT/WebReportsApp,/App:$ROOT/App,/ArchiveRedirect:$ROOT/ArchiveRedirect" \
     > "$RUN/host.log" 2>&1 &
   echo $! > "$RUN/host.pid"
   nohup nginx -p "$RUN/nginx/" -c "$ROOT/stubs/nginx.conf" > "$RUN/nginx.log" 2>&1 &
